@@ -1,0 +1,59 @@
+Partial Class frmInfoServer
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents CmdCancel As System.Windows.Forms.Button
+    Friend WithEvents CmdEdit As System.Windows.Forms.Button
+    Friend WithEvents lblServerid As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents ChkFTP As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkHTTP As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkOracle As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkPING As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkPOP3 As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkSQLServer As System.Windows.Forms.CheckBox
+    Friend WithEvents TxtFTPUser As System.Windows.Forms.TextBox
+    Friend WithEvents TxtFTPPass As System.Windows.Forms.TextBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents TxtDisplayName As System.Windows.Forms.TextBox
+    Friend WithEvents TxtIpAddr As System.Windows.Forms.TextBox
+    Friend WithEvents CmbYaku As System.Windows.Forms.ComboBox
+    Friend WithEvents TxtOraclePass As System.Windows.Forms.TextBox
+    Friend WithEvents TxtOracleUser As System.Windows.Forms.TextBox
+    Friend WithEvents TxtPOP3Pass As System.Windows.Forms.TextBox
+    Friend WithEvents TxtPOP3User As System.Windows.Forms.TextBox
+    Friend WithEvents TxtSQLServerPass As System.Windows.Forms.TextBox
+    Friend WithEvents TxtSQLServerUser As System.Windows.Forms.TextBox
+    Friend WithEvents TxtSQLServerConnectDB As System.Windows.Forms.TextBox
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents lblMakeDate As System.Windows.Forms.Label
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents lblUpDate As System.Windows.Forms.Label
+    Friend WithEvents ChkStopWatch As System.Windows.Forms.CheckBox
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents ChkFileShare As System.Windows.Forms.CheckBox
+    Friend WithEvents TxtShare As System.Windows.Forms.TextBox
+    Friend WithEvents TxtPOP3Port As System.Windows.Forms.TextBox
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents TxtOracleDataSource As System.Windows.Forms.TextBox
+    Friend WithEvents Label30 As System.Windows.Forms.Label
+    Friend WithEvents Label29 As System.Windows.Forms.Label
+    Friend WithEvents Label25 As System.Windows.Forms.Label
+    Friend WithEvents Label26 As System.Windows.Forms.Label
+    Friend WithEvents Label27 As System.Windows.Forms.Label
+    Friend WithEvents Label28 As System.Windows.Forms.Label
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents Label23 As System.Windows.Forms.Label
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents lbl As System.Windows.Forms.Label
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+
+End Class

@@ -1,0 +1,53 @@
+Partial Class frmInfoServer
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents TxtSystemName As System.Windows.Forms.TextBox
+    Friend WithEvents TxtHttp As System.Windows.Forms.TextBox
+    Friend WithEvents objStatus As System.Windows.Forms.StatusStrip
+    Friend WithEvents objStatusLabel As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents PanOutOf As System.Windows.Forms.Panel
+    Friend WithEvents CmdCloseOutOf As System.Windows.Forms.Button
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents CmdOutOf As System.Windows.Forms.Button
+    Friend WithEvents TxtFromHH As System.Windows.Forms.TextBox
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents Label31 As System.Windows.Forms.Label
+    Friend WithEvents TxtToMM As System.Windows.Forms.TextBox
+    Friend WithEvents TxtToHH As System.Windows.Forms.TextBox
+    Friend WithEvents TxtFromMM As System.Windows.Forms.TextBox
+    Friend WithEvents PanBase As System.Windows.Forms.Panel
+    Friend WithEvents Label32 As System.Windows.Forms.Label
+    Friend WithEvents ChkOutOfWeekSu As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkOutOfWeekSa As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkOutOfWeekFr As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkOutOfWeekTh As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkOutOfWeekWe As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkOutOfWeekTu As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkOutOfWeekMo As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkOutOfWeekAll As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkOutOf As System.Windows.Forms.CheckBox
+    Friend WithEvents lblOutOf As System.Windows.Forms.Label
+    Friend WithEvents Label33 As System.Windows.Forms.Label
+    Friend WithEvents ChkOutOfFTP As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkOutOfHTTP As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkOutOfOracle As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkOutOfPING As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkOutOfPOP3 As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkOutOfSQLServer As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkOutOfFileShare As System.Windows.Forms.CheckBox
+    Friend WithEvents CmdConnSQLServer As System.Windows.Forms.Button
+    Friend WithEvents CmdConnOra As System.Windows.Forms.Button
+    Friend WithEvents objToolTip As System.Windows.Forms.ToolTip
+    Friend WithEvents lblMessage As System.Windows.Forms.Label
+    Friend WithEvents CmdConnFTP As System.Windows.Forms.Button
+    Friend WithEvents ChkOutOfSMTP As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkSMTP As System.Windows.Forms.CheckBox
+    Friend WithEvents TxtSMTPUser As System.Windows.Forms.TextBox
+    Friend WithEvents TxtSMTPPass As System.Windows.Forms.TextBox
+    Friend WithEvents ChkSMTPSSL As System.Windows.Forms.CheckBox
+    Friend WithEvents Label34 As System.Windows.Forms.Label
+    Friend WithEvents TxtSMTPPort As System.Windows.Forms.TextBox
+    Friend WithEvents CmdConnSMTP As System.Windows.Forms.Button
+    Friend WithEvents Label36 As System.Windows.Forms.Label
+End Class

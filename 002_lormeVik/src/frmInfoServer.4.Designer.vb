@@ -1,0 +1,50 @@
+Partial Class frmInfoServer
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label37 As System.Windows.Forms.Label
+    Friend WithEvents Label38 As System.Windows.Forms.Label
+    Friend WithEvents CmdConnMySQL As System.Windows.Forms.Button
+    Friend WithEvents TxtMySQLUser As System.Windows.Forms.TextBox
+    Friend WithEvents TxtMySQLPass As System.Windows.Forms.TextBox
+    Friend WithEvents TxtMySQLConnectDB As System.Windows.Forms.TextBox
+    Friend WithEvents ChkMySQL As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkOutOfMySQL As System.Windows.Forms.CheckBox
+    Friend WithEvents CmdHTTP As System.Windows.Forms.Button
+    Friend WithEvents TxtEventLogUser As System.Windows.Forms.TextBox
+    Friend WithEvents TxtEventLogPass As System.Windows.Forms.TextBox
+    Friend WithEvents ChkEventLog As System.Windows.Forms.CheckBox
+    Friend WithEvents CmdConnEventLog As System.Windows.Forms.Button
+    Friend WithEvents ChkOutOfEventLog As System.Windows.Forms.CheckBox
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents ChkOutOfWeekSuAllTime As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkOutOfWeekSaAllTime As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkOutOfWeekFrAllTime As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkOutOfWeekThAllTime As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkOutOfWeekWeAllTime As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkOutOfWeekTuAllTime As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkOutOfWeekMoAllTime As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkOutOfCPU As System.Windows.Forms.CheckBox
+    Friend WithEvents Label39 As System.Windows.Forms.Label
+    Friend WithEvents cmdSNMP As System.Windows.Forms.Button
+    Friend WithEvents ChkSNMP As System.Windows.Forms.CheckBox
+    Friend WithEvents txtCommunityNm As System.Windows.Forms.TextBox
+    Friend WithEvents chkRemote As System.Windows.Forms.CheckBox
+    Friend WithEvents Label41 As System.Windows.Forms.Label
+    Friend WithEvents TxtToMM02 As System.Windows.Forms.TextBox
+    Friend WithEvents TxtToHH02 As System.Windows.Forms.TextBox
+    Friend WithEvents TxtFromMM02 As System.Windows.Forms.TextBox
+    Friend WithEvents TxtFromHH02 As System.Windows.Forms.TextBox
+    Friend WithEvents ChkOutOf02 As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkOutOfRDP As System.Windows.Forms.CheckBox
+    Friend WithEvents cmdRDPConnect As System.Windows.Forms.Button
+    Friend WithEvents ChkRDPConnect As System.Windows.Forms.CheckBox
+    Friend WithEvents txtPasswordRDP As System.Windows.Forms.TextBox
+    Friend WithEvents cmdViewPW As System.Windows.Forms.Button
+    Friend WithEvents Label43 As System.Windows.Forms.Label
+    Friend WithEvents Label42 As System.Windows.Forms.Label
+    Friend WithEvents txtRDPH As System.Windows.Forms.TextBox
+    Friend WithEvents txtRDPW As System.Windows.Forms.TextBox
+    Friend WithEvents lblColor As System.Windows.Forms.Label
+    Friend WithEvents txtRemoteConnectID As TextBox
+    Friend WithEvents Label44 As Label
+End Class
