@@ -161,12 +161,18 @@ Module basComm
         Return False
     End Function
 
-    Public Function pIn2String(ByVal varIn As Object) As String
-        Dim s As String = ""
+    Public Function pIn2String(ByVal varIn As Object, Optional ByVal bolSpaceChk As Boolean = False, Optional ByVal strDefault As String = "") As String
+        Dim s As String = strDefault
         If IsNothing(varIn) Then Return s
         If varIn.ToString = "" Then Return s
+        If bolSpaceChk AndAlso IsNull(varIn, True) Then Return s
         s = Trim(varIn)
         Return s
+    End Function
+
+    Public Function pIsDate(ByVal varIn As Object, Optional ByVal bolSpaceChk As Boolean = True) As Boolean
+        If IsNull(varIn, bolSpaceChk) Then Return False
+        Return IsDate(varIn)
     End Function
 
     Public Function pIn2Number(ByVal varIn As Object) As Double
@@ -719,6 +725,28 @@ Module basComm
         Return rtnStr
     End Function
 
+    ''' <summary>
+    ''' OSが起動してからの分数
+    ''' </summary>
+    Public Function pGetSyetemUpMinutes() As Long
+        Return (Environment.TickCount And Integer.MaxValue) \ 60000
+    End Function
+
+    ''' <summary>
+    ''' Jet で .mdb に接続する. Jet の無い環境では接続を作らずに failed を返す.
+    ''' </summary>
+    Public Function pOLEDBConnectDB(ByVal strFile As String, ByRef cn As System.Data.OleDb.OleDbConnection, ByVal strUser As String, ByVal strPass As String, Optional ByVal bolMsg As Boolean = True) As eRetCode
+        Try
+            If Environment.OSVersion.Platform <> PlatformID.Win32NT Then Throw New PlatformNotSupportedException("Jet OLE DB はこの環境にありません.")
+            cn = New System.Data.OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & strFile & ";User ID=" & strUser & ";Jet OLEDB:Database Password=" & strPass & ";")
+            cn.Open()
+            Return eRetCode.ok
+        Catch ex As Exception
+            If bolMsg Then MsgBox(ex.Message, MsgBoxStyle.Exclamation)
+            Return eRetCode.failed
+        End Try
+    End Function
+
     Public Function pGetOSVersion(ByVal eReturn As eOsVerReturn) As String
         Dim strMsg As String = System.Environment.OSVersion.VersionString
         If eReturn = eOsVerReturn.rShout Then
@@ -751,6 +779,11 @@ Module basComm
         ok = 0
         faile = -1
         other = 2
+    End Enum
+
+    Public Enum eRetCode
+        ok = 0
+        failed = -1
     End Enum
 
     Public Sub pAddArrange2Moji(ByVal strAdd As String, ByRef rArrange() As String)
@@ -832,6 +865,14 @@ Module basComm
     ''' <summary>
     ''' ErrMsg is filled by pSendMail when sending fails.
     ''' </summary>
+    Public Structure pinfDbSetting
+        Public strHostName As String
+        Public strUserName As String
+        Public strPassword As String
+        Public strDBname As String
+        Public lngPort As Long
+    End Structure
+
     Public Structure pinfMail
         Public Smtp As String
         '設定ファイルから取得

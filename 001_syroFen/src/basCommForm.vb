@@ -8,7 +8,8 @@ Const mKEY_KUGI As String = ":"
     Public Sub pAddListBoxItem(strText As String, ByRef objLst As ListBox, _
     Optional bolFindChk As Boolean = True, Optional bolPutTime As Boolean = False, _
     Optional bolSelected As Boolean = True, Optional bolTimeHeader As Boolean = False, _
-    Optional bolLastSelected As Boolean = False, Optional bolCRLF As Boolean = False)
+    Optional bolLastSelected As Boolean = False, Optional bolCRLF As Boolean = False, _
+    Optional bolRefresh As Boolean = True)
         Dim intLoop As Integer = 0
         Dim bolFind As Boolean = False
         Dim bolTab As Boolean = False
@@ -81,7 +82,29 @@ Const mKEY_KUGI As String = ":"
         ' selection.
         If bolLastSelected Then objLst.SelectedIndex = objLst.Items.Count - 1
         objLst.EndUpdate()
-        objLst.Refresh()
+        If bolRefresh Then objLst.Refresh()
+    End Sub
+
+    ''' <summary>
+    ''' メッセージラベルを表示・非表示にし, 重い処理の前に描画させる.
+    ''' </summary>
+    Public Sub pShowMessageLabel(objF As Form, objLbl As Label, bolShow As Boolean, strMsg As String, Optional intDoEvents As Integer = 1)
+        objLbl.Text = strMsg
+        objLbl.Visible = bolShow
+        If bolShow Then objLbl.BringToFront()
+        objF.Refresh()
+        For intLoop As Integer = 1 To intDoEvents
+            Application.DoEvents()
+        Next
+    End Sub
+
+    Public Sub pControlRedrawOff(objF As Form)
+        objF.SuspendLayout()
+    End Sub
+
+    Public Sub pControlRedrawOn(objF As Form)
+        objF.ResumeLayout()
+        objF.Refresh()
     End Sub
 
     ''' <summary>
@@ -231,7 +254,7 @@ Const mKEY_KUGI As String = ":"
         Dim strPath As String = ""
         Dim strFile As String = ""
 
-        strPath = pGetPath2NasubyAppExeRoute()
+        strPath = pGetPath2GalratecAppExeRoute()
         Call pCreatePath(strPath)
 
         ' Setting bolSetTagName with a Tag keeps a separate file for each Tag, e.g. Main_A_frm.ini

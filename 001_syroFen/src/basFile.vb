@@ -50,6 +50,8 @@ Module basFile
         ' any case, is cut, so "file:\C:\app" becomes "C:\app".
         If InStr(LCase(pAppPath), "file:\") = 1 Then
             pAppPath = Mid(pAppPath, 7)
+        ElseIf InStr(LCase(pAppPath), "file:") = 1 Then
+            pAppPath = Mid(pAppPath, 6)
         End If
     End Function
 
@@ -70,6 +72,23 @@ Module basFile
         End If
     End Function
 
+
+    ''' <summary>
+    ''' ファイルが有れば削除する. 削除できなかった時は rMsg に理由を返す.
+    ''' </summary>
+    Public Function pFileDelete(ByVal strFile As String, ByRef rMsg As String) As basComm.eRetCode
+        Try
+            If File.Exists(strFile) Then File.Delete(strFile)
+            Return basComm.eRetCode.ok
+        Catch ex As Exception
+            rMsg = ex.Message
+            Return basComm.eRetCode.failed
+        End Try
+    End Function
+
+    Public Sub pSetFileDateTime(ByVal strFile As String, ByVal datFile As Date)
+        File.SetLastWriteTime(strFile, datFile)
+    End Sub
 
     '-----------------------------------
     'function ... pChk_File

@@ -49,6 +49,9 @@ Module basServerWatcher
     Public pFILE_MDB As String = "lormeVik.mdb"
 
     Public pMSG_監視停止 As String = "停止"
+    Public pbolPcMonitor As Boolean = False
+    Public pobjColorFore As Color
+    Public pobjColorBack As Color
     '''
     ''' ファイル読み込みエンコーダー
     ''' </summary>
@@ -68,8 +71,8 @@ Module basServerWatcher
 
     ''' <summary>
     ''' One structure serves every monitored service, and each service uses only some fields. Http
-    ''' keeps its address in http, POP3 and SMTP use Port, SMTP also uses SSL, and CPU uses intNum
-    ''' and bolTest. In the server file, FileShare stores only Checked and Share.
+    ''' keeps its address in http, POP3 and SMTP use Port, SMTP also uses SSL, and CPU uses intNum,
+    ''' bolTest and Community. In the server file, FileShare stores only Checked and Share.
     ''' </summary>
     Public Structure pUserPass
         '' チェックボックス
@@ -89,12 +92,14 @@ Module basServerWatcher
         ''
         Public intNum As Integer
         Public bolTest As Boolean
+        '' SNMPコミュニティ名
+        Public Community As String
     End Structure
 
     ''' <summary>
     ''' Per-server settings, loaded from and saved to one text file per server by
-    ''' pGetSaveServerInfo. Every field except filename, OutOfTimeFromNum, OutOfTimeToNum and
-    ''' bolTrunStart has its own key in that file.
+    ''' pGetSaveServerInfo. Every field except filename, OutOfTimeFromNum, OutOfTimeToNum, their 02
+    ''' pair, bolColorSet and bolTrunStart has its own key in that file.
     ''' </summary>
     Public Structure pinfServer
         '' サーバー基本情報
@@ -103,15 +108,29 @@ Module basServerWatcher
         Public SystemName As String
         Public Yakuwari As String
         Public IpAddr As String
+        Public VMType As String
+        Public VMHost As String
+        Public bolRemote As Boolean
+        Public strPasswordRDP As String
+        Public bolPasswordDiaplay As Boolean
+        Public intRDPW As Integer
+        Public intRDPH As Integer
+        Public strRemoteConnectID As String
+        Public objForeColor As Color
+        Public objBackColor As Color
+        '' 色設定有無（読込時、前景色・背景色とも0以外ならTrue）
+        Public bolColorSet As Boolean
         Public FileShare As pUserPass
         Public Ftp As pUserPass
         Public Http As pUserPass
         Public Ping As pUserPass
+        Public RDPConnect As pUserPass
         Public Pop3 As pUserPass
         Public SMTP As pUserPass
         Public Oracle As pUserPass
         Public SqlServer As pUserPass
         Public MySql As pUserPass
+        Public Postgre As pUserPass
         Public EventLog As pUserPass
         Public CPU As pUserPass
         Public MakeDate As String
@@ -135,6 +154,12 @@ Module basServerWatcher
         ''' </summary>
         Public OutOfTimeFromNum As Integer
         Public OutOfTimeToNum As Integer
+        '' 除外時間帯２
+        Public OutOfOn02 As pChecked
+        Public OutOfTimeFrom02 As String
+        Public OutOfTimeTo02 As String
+        Public OutOfTimeFromNum02 As Integer
+        Public OutOfTimeToNum02 As Integer
         Public OutOfWeekMon As pChecked
         Public OutOfWeekTues As pChecked
         Public OutOfWeekWednes As pChecked
@@ -155,13 +180,16 @@ Module basServerWatcher
         Public OutOfFtp As pChecked
         Public OutOfHttp As pChecked
         Public OutOfPing As pChecked
+        Public OutOfRDP As pChecked
         Public OutOfPop3 As pChecked
         Public OutOfSmtp As pChecked
         Public OutOfOracle As pChecked
         Public OutOfSqlServer As pChecked
         Public OutOfMySql As pChecked
+        Public OutOfPostgre As pChecked
         Public OutOfEventLog As pChecked
         Public OutOfCPU As pChecked
+        Public OutOfDisk As pChecked
 
         '' TrunStart情報
         Public bolTrunStart As Boolean
@@ -730,9 +758,12 @@ Module basServerWatcher
             If Not System.IO.File.Exists(strFileName) Then
             Else
                 ' The structure is reset before reading, so fields absent from the file come back
-                ' as Nothing, False or 0. The caller's filename is cleared too, because it is not
-                ' one of the keys.
+                ' as Nothing, False or 0, except the newer strings set to "" here. The caller's
+                ' filename is cleared too, because it is not one of the keys.
                 infSv = New pinfServer
+                infSv.VMType = "" : infSv.VMHost = "" : infSv.strPasswordRDP = "" : infSv.strRemoteConnectID = ""
+                infSv.OutOfTimeFrom02 = "" : infSv.OutOfTimeTo02 = "" : infSv.CPU.Community = ""
+                infSv.Postgre.User = "" : infSv.Postgre.Pass = "" : infSv.Postgre.ConnectDb = ""
                 Try
                     Dim objFile As System.IO.StreamReader
                     objFile = New System.IO.StreamReader(strFileName, System.Text.Encoding.GetEncoding("Shift-JIS"))
@@ -767,6 +798,26 @@ Module basServerWatcher
                                         infSv.Yakuwari = strVal
                                     Case "SERVER_ADDRESS" & mKEY_KUGI
                                         infSv.IpAddr = strVal
+                                    Case "VM_TYPE" & mKEY_KUGI
+                                        infSv.VMType = strVal
+                                    Case "VM_HOST" & mKEY_KUGI
+                                        infSv.VMHost = strVal
+                                    Case "REMOTE_CHECKED" & mKEY_KUGI
+                                        infSv.bolRemote = bolCheck
+                                    Case "RDP_PASS" & mKEY_KUGI
+                                        infSv.strPasswordRDP = strVal
+                                    Case "RDP_PASS_DISPLAY" & mKEY_KUGI
+                                        infSv.bolPasswordDiaplay = bolCheck
+                                    Case "RDP_WIDTH" & mKEY_KUGI
+                                        infSv.intRDPW = CInt(pIn2Number(strVal))
+                                    Case "RDP_HEIGHT" & mKEY_KUGI
+                                        infSv.intRDPH = CInt(pIn2Number(strVal))
+                                    Case "REMOTE_CONNECTID" & mKEY_KUGI
+                                        infSv.strRemoteConnectID = strVal
+                                    Case "FORECOLOR" & mKEY_KUGI
+                                        infSv.objForeColor = Color.FromArgb(CInt(pIn2Number(strVal)))
+                                    Case "BACKCOLOR" & mKEY_KUGI
+                                        infSv.objBackColor = Color.FromArgb(CInt(pIn2Number(strVal)))
 
                                         '' ファイル共有
                                     Case "FILESHARE_CHECHKED" & mKEY_KUGI
@@ -792,6 +843,10 @@ Module basServerWatcher
                                     Case "PING_CHECKED" & mKEY_KUGI
                                         infSv.Ping.Checked = bolCheck
 
+                                        '' RDP
+                                    Case "RDP_CHECKED" & mKEY_KUGI
+                                        infSv.RDPConnect.Checked = bolCheck
+
                                         '' POP3
                                     Case "POP3_CHECKED" & mKEY_KUGI
                                         infSv.Pop3.Checked = bolCheck
@@ -811,6 +866,8 @@ Module basServerWatcher
                                         infSv.Oracle.Pass = strVal
                                     Case "ORACLE_DATASOURCE" & mKEY_KUGI
                                         infSv.Oracle.ConnectDb = strVal
+                                    Case "ORACLE_PORT" & mKEY_KUGI
+                                        infSv.Oracle.Port = CInt(pcNumeric(strVal))
 
                                         '' SQL SERVER
                                     Case "SQLSERVER_CHECKED" & mKEY_KUGI
@@ -821,6 +878,8 @@ Module basServerWatcher
                                         infSv.SqlServer.Pass = strVal
                                     Case "SQLSERVER_CONNECTDB" & mKEY_KUGI
                                         infSv.SqlServer.ConnectDb = strVal
+                                    Case "SQLSERVER_PORT" & mKEY_KUGI
+                                        infSv.SqlServer.Port = CInt(pcNumeric(strVal))
 
                                         '' MYSQL
                                     Case "MYSQL_CHECKED" & mKEY_KUGI
@@ -831,6 +890,20 @@ Module basServerWatcher
                                         infSv.MySql.Pass = strVal
                                     Case "MYSQL_CONNECTDB" & mKEY_KUGI
                                         infSv.MySql.ConnectDb = strVal
+                                    Case "MYSQL_PORT" & mKEY_KUGI
+                                        infSv.MySql.Port = CInt(pcNumeric(strVal))
+
+                                        '' POSTGRE
+                                    Case "POSTGRE_CHECKED" & mKEY_KUGI
+                                        infSv.Postgre.Checked = bolCheck
+                                    Case "POSTGRE_USER" & mKEY_KUGI
+                                        infSv.Postgre.User = strVal
+                                    Case "POSTGRE_PASS" & mKEY_KUGI
+                                        infSv.Postgre.Pass = strVal
+                                    Case "POSTGRE_CONNECTDB" & mKEY_KUGI
+                                        infSv.Postgre.ConnectDb = strVal
+                                    Case "POSTGRE_PORT" & mKEY_KUGI
+                                        infSv.Postgre.Port = CInt(pcNumeric(strVal))
                                         '' EVENTLOG
                                     Case "EVENTLOG_CHECKED" & mKEY_KUGI
                                         infSv.EventLog.Checked = bolCheck
@@ -848,6 +921,8 @@ Module basServerWatcher
                                         infSv.CPU.intNum = CInt(pIn2Number(strVal))
                                     Case "CPU_CHKTEST" & mKEY_KUGI
                                         infSv.CPU.bolTest = bolCheck
+                                    Case "CPU_COMMUNITY" & mKEY_KUGI
+                                        infSv.CPU.Community = strVal
 
 
                                         '' SMTP
@@ -875,6 +950,12 @@ Module basServerWatcher
                                         infSv.OutOfTimeFrom = strVal
                                     Case "OUTOF_TIME_TO" & mKEY_KUGI
                                         infSv.OutOfTimeTo = strVal
+                                    Case "OUTOF_ON02" & mKEY_KUGI
+                                        infSv.OutOfOn02.Checked = bolCheck
+                                    Case "OUTOF_TIME_FROM02" & mKEY_KUGI
+                                        infSv.OutOfTimeFrom02 = strVal
+                                    Case "OUTOF_TIME_TO02" & mKEY_KUGI
+                                        infSv.OutOfTimeTo02 = strVal
                                     Case "OUTOF_WEEK_MON" & mKEY_KUGI
                                         infSv.OutOfWeekMon.Checked = bolCheck
                                     Case "OUTOF_WEEK_TUES" & mKEY_KUGI
@@ -915,6 +996,8 @@ Module basServerWatcher
                                         infSv.OutOfHttp.Checked = bolCheck
                                     Case "OUTOF_PING_CHECKED" & mKEY_KUGI
                                         infSv.OutOfPing.Checked = bolCheck
+                                    Case "OUTOF_RDP_CHECKED" & mKEY_KUGI
+                                        infSv.OutOfRDP.Checked = bolCheck
                                     Case "OUTOF_POP3_CHECKED" & mKEY_KUGI
                                         infSv.OutOfPop3.Checked = bolCheck
                                     Case "OUTOF_SMTP_CHECKED" & mKEY_KUGI
@@ -925,10 +1008,14 @@ Module basServerWatcher
                                         infSv.OutOfSqlServer.Checked = bolCheck
                                     Case "OUTOF_MYSQL_CHECKED" & mKEY_KUGI
                                         infSv.OutOfMySql.Checked = bolCheck
+                                    Case "OUTOF_POSTGRE_CHECKED" & mKEY_KUGI
+                                        infSv.OutOfPostgre.Checked = bolCheck
                                     Case "OUTOF_EVENTLOG_CHECKED" & mKEY_KUGI
                                         infSv.OutOfEventLog.Checked = bolCheck
                                     Case "OUTOF_CPU_CHECKED" & mKEY_KUGI
                                         infSv.OutOfCPU.Checked = bolCheck
+                                    Case "OUTOF_DISK_CHECKED" & mKEY_KUGI
+                                        infSv.OutOfDisk.Checked = bolCheck
 
 
                                 End Select
@@ -940,6 +1027,10 @@ Module basServerWatcher
                     ' "22:00" becomes "2200".
                     infSv.OutOfTimeFromNum = CInt(pIn2Number(infSv.OutOfTimeFrom.Replace(mKEY_KUGI, "")))
                     infSv.OutOfTimeToNum = CInt(pIn2Number(infSv.OutOfTimeTo.Replace(mKEY_KUGI, "")))
+                    infSv.OutOfTimeFromNum02 = CInt(pIn2Number(infSv.OutOfTimeFrom02.Replace(mKEY_KUGI, "")))
+                    infSv.OutOfTimeToNum02 = CInt(pIn2Number(infSv.OutOfTimeTo02.Replace(mKEY_KUGI, "")))
+                    ' Colours count as set only when both keys gave a colour (a missing key leaves 0).
+                    infSv.bolColorSet = (infSv.objForeColor.ToArgb <> 0 And infSv.objBackColor.ToArgb <> 0)
 
                     '' ログファイルをクローズ
                     objFile.Close()
@@ -973,14 +1064,24 @@ Module basServerWatcher
                 objFile.WriteLine("# Make Computer:" & pGetComputerName())
                 objFile.WriteLine("------------------------------------------------------")
 
-                ' Every string field must be set (an empty string is enough) before saving,
-                ' because ToString is called on each. A Nothing field raises an error part-way
-                ' through the write.
+                ' Every string field written with ToString must be set (an empty string is
+                ' enough) before saving. A Nothing field raises an error part-way through the
+                ' write. The newer fields are written without ToString, so Nothing saves as "".
                 objFile.Write("SERVER_ID" & mKEY_KUGI & infSv.ServerId.ToString & vbCrLf)
                 objFile.Write("SERVER_NAME" & mKEY_KUGI & infSv.ServerName.ToString & vbCrLf)
                 objFile.Write("SYSTEMNAME" & mKEY_KUGI & infSv.SystemName.ToString & vbCrLf)
                 objFile.Write("SERVER_PART" & mKEY_KUGI & infSv.Yakuwari.ToString & vbCrLf)
                 objFile.Write("SERVER_ADDRESS" & mKEY_KUGI & infSv.IpAddr.ToString & vbCrLf)
+                objFile.Write("VM_TYPE" & mKEY_KUGI & infSv.VMType & vbCrLf)
+                objFile.Write("VM_HOST" & mKEY_KUGI & infSv.VMHost & vbCrLf)
+                objFile.Write("REMOTE_CHECKED" & mKEY_KUGI & infSv.bolRemote.ToString & vbCrLf)
+                objFile.Write("RDP_PASS" & mKEY_KUGI & infSv.strPasswordRDP & vbCrLf)
+                objFile.Write("RDP_PASS_DISPLAY" & mKEY_KUGI & infSv.bolPasswordDiaplay.ToString & vbCrLf)
+                objFile.Write("RDP_WIDTH" & mKEY_KUGI & infSv.intRDPW.ToString & vbCrLf)
+                objFile.Write("RDP_HEIGHT" & mKEY_KUGI & infSv.intRDPH.ToString & vbCrLf)
+                objFile.Write("REMOTE_CONNECTID" & mKEY_KUGI & infSv.strRemoteConnectID & vbCrLf)
+                objFile.Write("FORECOLOR" & mKEY_KUGI & infSv.objForeColor.ToArgb.ToString & vbCrLf)
+                objFile.Write("BACKCOLOR" & mKEY_KUGI & infSv.objBackColor.ToArgb.ToString & vbCrLf)
 
                 '' ファイル共有
                 objFile.Write("FILESHARE_CHECHKED" & mKEY_KUGI & infSv.FileShare.Checked.ToString & vbCrLf)
@@ -1001,6 +1102,9 @@ Module basServerWatcher
                 '' PING
                 objFile.Write("PING_CHECKED" & mKEY_KUGI & infSv.Ping.Checked.ToString & vbCrLf)
 
+                '' RDP
+                objFile.Write("RDP_CHECKED" & mKEY_KUGI & infSv.RDPConnect.Checked.ToString & vbCrLf)
+
                 '' POP3
                 objFile.Write("POP3_CHECKED" & mKEY_KUGI & infSv.Pop3.Checked.ToString & vbCrLf)
                 objFile.Write("POP3_USER" & mKEY_KUGI & infSv.Pop3.User.ToString & vbCrLf)
@@ -1012,18 +1116,28 @@ Module basServerWatcher
                 objFile.Write("ORACLE_USER" & mKEY_KUGI & infSv.Oracle.User.ToString & vbCrLf)
                 objFile.Write("ORACLE_PASS" & mKEY_KUGI & infSv.Oracle.Pass.ToString & vbCrLf)
                 objFile.Write("ORACLE_DATASOURCE" & mKEY_KUGI & infSv.Oracle.ConnectDb.ToString & vbCrLf)
+                objFile.Write("ORACLE_PORT" & mKEY_KUGI & infSv.Oracle.Port.ToString & vbCrLf)
 
                 '' SQL SERVER
                 objFile.Write("SQLSERVER_CHECKED" & mKEY_KUGI & infSv.SqlServer.Checked.ToString & vbCrLf)
                 objFile.Write("SQLSERVER_USER" & mKEY_KUGI & infSv.SqlServer.User.ToString & vbCrLf)
                 objFile.Write("SQLSERVER_PASS" & mKEY_KUGI & infSv.SqlServer.Pass.ToString & vbCrLf)
                 objFile.Write("SQLSERVER_CONNECTDB" & mKEY_KUGI & infSv.SqlServer.ConnectDb.ToString & vbCrLf)
+                objFile.Write("SQLSERVER_PORT" & mKEY_KUGI & infSv.SqlServer.Port.ToString & vbCrLf)
 
                 '' MYSQL
                 objFile.Write("MYSQL_CHECKED" & mKEY_KUGI & infSv.MySql.Checked.ToString & vbCrLf)
                 objFile.Write("MYSQL_USER" & mKEY_KUGI & infSv.MySql.User.ToString & vbCrLf)
                 objFile.Write("MYSQL_PASS" & mKEY_KUGI & infSv.MySql.Pass.ToString & vbCrLf)
                 objFile.Write("MYSQL_CONNECTDB" & mKEY_KUGI & infSv.MySql.ConnectDb.ToString & vbCrLf)
+                objFile.Write("MYSQL_PORT" & mKEY_KUGI & infSv.MySql.Port.ToString & vbCrLf)
+
+                '' POSTGRE
+                objFile.Write("POSTGRE_CHECKED" & mKEY_KUGI & infSv.Postgre.Checked.ToString & vbCrLf)
+                objFile.Write("POSTGRE_USER" & mKEY_KUGI & infSv.Postgre.User & vbCrLf)
+                objFile.Write("POSTGRE_PASS" & mKEY_KUGI & infSv.Postgre.Pass & vbCrLf)
+                objFile.Write("POSTGRE_CONNECTDB" & mKEY_KUGI & infSv.Postgre.ConnectDb & vbCrLf)
+                objFile.Write("POSTGRE_PORT" & mKEY_KUGI & infSv.Postgre.Port.ToString & vbCrLf)
 
                 '' EVENTLOG
                 objFile.Write("EVENTLOG_CHECKED" & mKEY_KUGI & infSv.EventLog.Checked.ToString & vbCrLf)
@@ -1037,6 +1151,7 @@ Module basServerWatcher
                 objFile.Write("CPU_PASS" & mKEY_KUGI & infSv.CPU.Pass.ToString & vbCrLf)
                 objFile.Write("CPU_NUM" & mKEY_KUGI & infSv.CPU.intNum.ToString & vbCrLf)
                 objFile.Write("CPU_CHKTEST" & mKEY_KUGI & infSv.CPU.bolTest.ToString & vbCrLf)
+                objFile.Write("CPU_COMMUNITY" & mKEY_KUGI & infSv.CPU.Community & vbCrLf)
 
                 '' SMTP
                 objFile.Write("SMTP_CHECKED" & mKEY_KUGI & infSv.SMTP.Checked.ToString & vbCrLf)
@@ -1053,9 +1168,12 @@ Module basServerWatcher
 
                 objFile.Write("STOP_WATCH" & mKEY_KUGI & infSv.StopWatch.Checked.ToString & vbCrLf)
                 objFile.Write("OUTOF_ON" & mKEY_KUGI & infSv.OutOfOn.Checked.ToString & vbCrLf)
-                ' These two are written without ToString, unlike the other string fields.
+                ' These are written without ToString, like the newer string fields.
                 objFile.Write("OUTOF_TIME_FROM" & mKEY_KUGI & infSv.OutOfTimeFrom & vbCrLf)
                 objFile.Write("OUTOF_TIME_TO" & mKEY_KUGI & infSv.OutOfTimeTo & vbCrLf)
+                objFile.Write("OUTOF_ON02" & mKEY_KUGI & infSv.OutOfOn02.Checked.ToString & vbCrLf)
+                objFile.Write("OUTOF_TIME_FROM02" & mKEY_KUGI & infSv.OutOfTimeFrom02 & vbCrLf)
+                objFile.Write("OUTOF_TIME_TO02" & mKEY_KUGI & infSv.OutOfTimeTo02 & vbCrLf)
                 objFile.Write("OUTOF_WEEK_MON" & mKEY_KUGI & infSv.OutOfWeekMon.Checked.ToString & vbCrLf)
                 objFile.Write("OUTOF_WEEK_TUES" & mKEY_KUGI & infSv.OutOfWeekTues.Checked.ToString & vbCrLf)
                 objFile.Write("OUTOF_WEEK_WEDNES" & mKEY_KUGI & infSv.OutOfWeekWednes.Checked.ToString & vbCrLf)
@@ -1077,13 +1195,16 @@ Module basServerWatcher
                 objFile.Write("OUTOF_FTP_CHECHKED" & mKEY_KUGI & infSv.OutOfFtp.Checked.ToString & vbCrLf)
                 objFile.Write("OUTOF_HTTP_CHECKED" & mKEY_KUGI & infSv.OutOfHttp.Checked.ToString & vbCrLf)
                 objFile.Write("OUTOF_PING_CHECKED" & mKEY_KUGI & infSv.OutOfPing.Checked.ToString & vbCrLf)
+                objFile.Write("OUTOF_RDP_CHECKED" & mKEY_KUGI & infSv.OutOfRDP.Checked.ToString & vbCrLf)
                 objFile.Write("OUTOF_POP3_CHECKED" & mKEY_KUGI & infSv.OutOfPop3.Checked.ToString & vbCrLf)
                 objFile.Write("OUTOF_SMTP_CHECKED" & mKEY_KUGI & infSv.OutOfSmtp.Checked.ToString & vbCrLf)
                 objFile.Write("OUTOF_ORACLE_CHECKED" & mKEY_KUGI & infSv.OutOfOracle.Checked.ToString & vbCrLf)
                 objFile.Write("OUTOF_SQLSERVER_CHECKED" & mKEY_KUGI & infSv.OutOfSqlServer.Checked.ToString & vbCrLf)
                 objFile.Write("OUTOF_MYSQL_CHECKED" & mKEY_KUGI & infSv.OutOfMySql.Checked.ToString & vbCrLf)
+                objFile.Write("OUTOF_POSTGRE_CHECKED" & mKEY_KUGI & infSv.OutOfPostgre.Checked.ToString & vbCrLf)
                 objFile.Write("OUTOF_EVENTLOG_CHECKED" & mKEY_KUGI & infSv.OutOfEventLog.Checked.ToString & vbCrLf)
                 objFile.Write("OUTOF_CPU_CHECKED" & mKEY_KUGI & infSv.OutOfCPU.Checked.ToString & vbCrLf)
+                objFile.Write("OUTOF_DISK_CHECKED" & mKEY_KUGI & infSv.OutOfDisk.Checked.ToString & vbCrLf)
 
                 objFile.WriteLine("------------------------------------------------------")
                 objFile.Close()

@@ -48,6 +48,7 @@ Public Class clsWatcher
 
         Public bolSetCPUInfo As Boolean
         Public strIp As String
+        Public Community As String
         Public intRecCount As Integer
         Public sgnCPUMax As Single
         Public sgnCPUAvg As Single

@@ -9,10 +9,10 @@ Partial Public Class frmInfoServer
 #Region "フォームの定義"
 #End Region
 #Region "Forms Events"
-    Private Sub frmServerInfo_Activated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Activated
+    Private Sub frmServerInfo_Activated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Activated, Me.Shown
 
-        ' Activated fires every time the form regains focus; this flag limits the setup to the
-        ' first activation after Load, which resets it.
+        ' Activated fires every time the form regains focus (Mono raises only Shown); this flag
+        ' limits the setup to the first of them after Load, which resets it.
         If mActiveForm = True Then
             Exit Sub
         End If
@@ -232,7 +232,40 @@ CmdConnFTPExit:
 
 #Region "接続テストボタン"
     Private Sub CmdConnNetFhare_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdConnNetFhare.Click
+        If mbolEvents = True Then
+            Exit Sub
+        End If
+        mbolEvents = True
 
+        Dim strMessage As String = ""
+
+        objStatusLabel.Text = ""
+        If ChkFileShare.Checked = False Then
+            strMessage = "ファイル共有は監視対象外です."
+            Call MessageBox.Show(Me, strMessage, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            GoTo CmdConnNetShareExit
+        End If
+        If basComm.IsNull(Me.TxtShare.Text, True) Then
+            strMessage = "ファイル共有、共有フォルダ名が未設定です."
+            Call MessageBox.Show(Me, strMessage, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            TxtShare.Focus()
+            GoTo CmdConnNetShareExit
+        End If
+        Call basCommForm.pShowMessageLabel(Me, lblMessage, True, "ファイル共有.テスト中です...", 3)
+        Try
+            ' Same test as clsWatcher.ChkFileShare: listing the folder's files is enough.
+            Dim files As String() = System.IO.Directory.GetFiles(Me.TxtShare.Text)
+            strMessage = "ファイル共有テストが正常終了しました."
+            Call MessageBox.Show(Me, strMessage, "確認", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        Catch ex As Exception
+            strMessage = "ファイル共有に接続できませんでした."
+            strMessage = strMessage & vbCrLf & " " & ex.Message
+            strMessage = strMessage & vbCrLf & "のエラーがありました."
+            Call MessageBox.Show(Me, strMessage, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+        End Try
+CmdConnNetShareExit:
+        Call basCommForm.pShowMessageLabel(Me, lblMessage, False, "ファイル共有テスト中です...", 3)
+        mbolEvents = False
     End Sub
 
     Private Sub CmdConnOra_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdConnOra.Click
@@ -308,7 +341,7 @@ CmdConnSqlServerExit:
 
     Private Sub CmdConnSMTP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdConnSMTP.Click
 
-        Dim infSysSetting As New pinfSysSetting()
+        Dim infSysSetting As New pinfSys()
 
         Dim strMessage As String = "TestMail"
 
@@ -357,7 +390,7 @@ CmdConnSqlServerExit:
         End With
 
         ' SMTP.テスト
-        basComm.pRetVal = pSendMail(infSysSetting, "テストメール", "テストメールです.", strMessage, 120000)
+        basComm.pRetVal = basServerWatcher.pSendMail(infSysSetting, "テストメール", "テストメールです.", strMessage, 120000)
         If basComm.pRetVal = basComm.eRetCode.failed Then
             Call MessageBox.Show(Me, strMessage, "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GoTo CmdConnSmtpExit

@@ -170,7 +170,7 @@ Partial Public Class frmInfoServer
         Dim strFileData As String = pFILE_HEADER_SERVERINFO & strServerId & ".txt"
 
         '初期値
-        Dim objServer As New pinfServerWatcher
+        Dim objServer As New pinfServer
         Dim strMsg As String = ""
         Dim strWork As String = ""
 
@@ -197,12 +197,12 @@ Partial Public Class frmInfoServer
             ' loaded values and the rest keep whatever they showed before.
             Try
 
-                TxtDisplayName.Text = objServer.DisplayName
+                TxtDisplayName.Text = objServer.ServerName
 
                 pAddComboBoxItem(objServer.Yakuwari, CmbYaku, True, True, False)
 
                 ' TextBoxシステム名
-                TxtSystemName.Text = objServer.ComputerName
+                TxtSystemName.Text = objServer.SystemName
 
                 ' TextBoxアドレス
                 TxtIpAddr.Text = objServer.IpAddr
@@ -390,13 +390,13 @@ Partial Public Class frmInfoServer
                 TxtEventLogPass.Text = objServer.EventLog.Pass
 
                 'チェックボックスSNMP
-                ChkSNMP.Checked = objServer.SNMP.Checked
+                ChkSNMP.Checked = objServer.CPU.Checked
 
                 'TextBoxコミュニティ名SNMP
-                txtCommunityNm.Text = objServer.SNMP.Community
+                txtCommunityNm.Text = objServer.CPU.Community
 
                 'ラベル使用確認SNMP
-                lblOK_SNMP.Visible = objServer.SNMP.bolTest
+                lblOK_SNMP.Visible = objServer.CPU.bolTest
 
                 'ラベル作成日
                 lblMakeDate.Text = objServer.MakeDate
@@ -481,9 +481,9 @@ Partial Public Class frmInfoServer
                 ChkOutOfMySQL.Checked = objServer.OutOfMySql.Checked
                 ChkOutOfPostgre.Checked = objServer.OutOfPostgre.Checked
                 ChkOutOfEventLog.Checked = objServer.OutOfEventLog.Checked
-                ' The CPU exclusion box is stored in OutOfSNMP. SaveServerInfo writes it back the
+                ' The CPU exclusion box is stored in OutOfCPU. SaveServerInfo writes it back the
                 ' same way, so both sides must change together.
-                ChkOutOfCPU.Checked = objServer.OutOfSNMP.Checked
+                ChkOutOfCPU.Checked = objServer.OutOfCPU.Checked
                 ChkOutOfDisk.Checked = objServer.OutOfDisk.Checked
 
                 lblOutOf.Visible = ChkOutOf.Checked
@@ -526,7 +526,7 @@ Partial Public Class frmInfoServer
     Private Function SaveServerInfo() As eRetCode
 
         Dim intRetCode As eRetCode
-        Dim objServer As New pinfServerWatcher
+        Dim objServer As New pinfServer
 
         Dim strMsg As String = ""
         Dim intFromHH As Integer = 0
@@ -535,13 +535,13 @@ Partial Public Class frmInfoServer
         objServer.ServerId = lblServerid.Text
 
         ' TextBox表示名
-        objServer.DisplayName = TxtDisplayName.Text
+        objServer.ServerName = TxtDisplayName.Text
 
         ' ComboBox役割
         objServer.Yakuwari = CmbYaku.Text
 
         ' TextBoxシステム名
-        objServer.ComputerName = TxtSystemName.Text
+        objServer.SystemName = TxtSystemName.Text
 
         ' TextBoxアドレス
         objServer.IpAddr = TxtIpAddr.Text
@@ -703,26 +703,26 @@ Partial Public Class frmInfoServer
         '----------------------------------------------------------------
         'SNMP項目
         'チェックボックスSNMP
-        objServer.SNMP.Checked = False
+        objServer.CPU.Checked = False
         'ログインデーター
-        objServer.SNMP.bolTest = False
+        objServer.CPU.bolTest = False
         ' The SNMP values are reset first and filled only when Ping is checked. With Ping off, any
         ' SNMP settings on screen are saved as off and blank.
-        objServer.SNMP.User = ""
-        objServer.SNMP.Pass = ""
-        objServer.SNMP.intNum = 0
-        objServer.SNMP.bolTest = False
-        objServer.SNMP.Community = ""
+        objServer.CPU.User = ""
+        objServer.CPU.Pass = ""
+        objServer.CPU.intNum = 0
+        objServer.CPU.bolTest = False
+        objServer.CPU.Community = ""
 
 
         If objServer.Ping.Checked = False Then
         Else
             'チェックボックスSNMP
-            objServer.SNMP.Checked = ChkSNMP.Checked
+            objServer.CPU.Checked = ChkSNMP.Checked
             'ログインデーター
-            objServer.SNMP.Community = txtCommunityNm.Text
+            objServer.CPU.Community = txtCommunityNm.Text
             'OK判定
-            objServer.SNMP.bolTest = lblOK_SNMP.Visible
+            objServer.CPU.bolTest = lblOK_SNMP.Visible
         End If
 
         '作成日
@@ -828,8 +828,8 @@ Partial Public Class frmInfoServer
         objServer.OutOfMySql.Checked = ChkOutOfMySQL.Checked
         objServer.OutOfPostgre.Checked = ChkOutOfPostgre.Checked
         objServer.OutOfEventLog.Checked = ChkOutOfEventLog.Checked
-        ' This uses the same CPU-to-OutOfSNMP pairing as GetServerInfo.
-        objServer.OutOfSNMP.Checked = ChkOutOfCPU.Checked
+        ' This uses the same CPU-to-OutOfCPU pairing as GetServerInfo.
+        objServer.OutOfCPU.Checked = ChkOutOfCPU.Checked
         objServer.OutOfDisk.Checked = ChkOutOfDisk.Checked
 
         'ＳＥＴ
