@@ -444,6 +444,26 @@ Module basFTP
 
 
     ''' <summary>
+    ''' FTPサーバーにログオンできるか (FtpWebRequest)
+    ''' </summary>
+    ''' <param name="inf">struct</param>
+    ''' <param name="rMsg">戻りのMsg</param>
+    Public Function pFtpLogOn(inf As pInfFtp, ByRef rMsg As String) As eRetCode
+        pFtpLogOn = eRetCode.failed
+        Try
+            Dim request As System.Net.FtpWebRequest = _
+                DirectCast(System.Net.WebRequest.Create("ftp://" & inf.ServerName & "/"), System.Net.FtpWebRequest)
+            request.Credentials = New System.Net.NetworkCredential(inf.UserName, inf.PassWord)
+            request.Method = System.Net.WebRequestMethods.Ftp.PrintWorkingDirectory
+            request.Timeout = 10000
+            request.GetResponse().Close()
+            pFtpLogOn = eRetCode.ok
+        Catch ex As Exception
+            rMsg = ex.Message
+        End Try
+    End Function
+
+    ''' <summary>
     ''' FTPServer上のファイルリストの内容を変数に設定
     ''' </summary>
     Public Function pFTPGetFileList(infFTP As pInfFtp, ByRef rFiles As List(Of pinfFtpFiles), ByRef rMsg As String) As eRetCode

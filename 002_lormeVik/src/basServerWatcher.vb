@@ -444,9 +444,9 @@ Module basServerWatcher
     Public Function pGetFileMDB() As String
         ' The mdb path is built from the program folder, not from the AppData folder used for
         ' every other file here.
-        Dim strPath As String = basFile.pGetAppPath()
+        Dim strPath As String = basFile.pAppPath()
 
-        Return basFile.pAdd_PathFileNet(strPath, pFILE_MDB)
+        Return basFile.pAdd_PathFile(strPath, pFILE_MDB)
     End Function
 
     ''

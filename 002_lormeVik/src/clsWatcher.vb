@@ -237,7 +237,7 @@ Public Class clsWatcher
 
         ' The send timeout is a third of pintResponseTimeSecond, given in milliseconds. Any failed
         ' send is reported as ng.
-        pRetVal = pSendMail(infMail, "テストメール", "テストメールです.", strMsg, pintResponseTimeSecond * 1000 / 3)
+        pRetVal = basServerWatcher.pSendMail(infMail, "テストメール", "テストメールです.", strMsg, pintResponseTimeSecond * 1000 / 3)
         If pRetVal = eRetCode.failed Then
             Call AddErrMsg("SMTPConnect:" & strMsg & "のエラーがありました.", rErr)
             Call AddErrMsg(vbTab + "Mail Server:" & infSv.IpAddr, rErr)

@@ -178,7 +178,7 @@ Partial Public Class frmInfoServer
         ' compares it with ChkStopWatch to decide whether to log a watch/stop change.
         mbolStop = False
 
-        objServer.filename = pAdd_PathFileNet(pGetPath2ServerInfo, strFileData)
+        objServer.filename = pAdd_PathFile(pGetPath2ServerInfo, strFileData)
 
         If System.IO.File.Exists(objServer.filename) = False Then
             Return eRetCode.failed

@@ -20,7 +20,7 @@ Public Class frmInfoSystem
         ' 　備考    :
         '-----------------------------------------------------------
         ' デフォルト位置を記録しておく.
-        pGetSaveFormSetting(eGet.eSave, Me, True, False, True)
+        basServerWatcher.pGetSaveFormSetting(eGet.eSave, Me, True, False, True)
 
     End Sub
 
@@ -69,7 +69,7 @@ Public Class frmInfoSystem
         ' 　備考    :
         '-----------------------------------------------------------
         '以前の位置とかを復元する.
-        pGetSaveFormSetting(eGet.eGet, Me, False, False, True)
+        basServerWatcher.pGetSaveFormSetting(eGet.eGet, Me, False, False, True)
 
         ' システム情報の読み込み
         GetSystemInfo()
@@ -223,7 +223,7 @@ Public Class frmInfoSystem
         infSysWork.SendMailAddr = Me.TxtSendMailAddr.Text
         infSysWork.FromMailAddr = Me.TxtFromMailAddr.Text
         '
-        pRetVal = pSendMail(infSysWork, "テストメール", "テストメールです.", strMsg, 120000)
+        pRetVal = basServerWatcher.pSendMail(infSysWork, "テストメール", "テストメールです.", strMsg, 120000)
         '
         If pRetVal = eRetCode.failed Then
             MsgBox(strMsg, vbCritical, "確認")

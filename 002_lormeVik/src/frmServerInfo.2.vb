@@ -313,7 +313,7 @@ Partial Public Class frmServerInfo
         wSys.SendMailAddr = "test@gmail.com"
         wSys.FromMailAddr = "test@gmail.com"
 
-        pRetVal = pSendMail(wSys, "テストメール", "テストメールです.", wMsg, 120000)
+        pRetVal = basServerWatcher.pSendMail(wSys, "テストメール", "テストメールです.", wMsg, 120000)
         If pRetVal = eRetCode.failed Then
             ' On failure, wMsg is shown as it comes back from pSendMail in place of the "TestMail"
             ' text.

@@ -82,7 +82,7 @@ Public Class frmWatcherMain
     '引数：なし
     '戻値：なし
     '------------------------------
-    Call pGetSaveFormSetting(eGet.eSave, Me, True, False, True)
+    Call basServerWatcher.pGetSaveFormSetting(eGet.eSave, Me, True, False, True)
 
     ' Application.ExitThread and Application.Exit are called only when bolQuitApplication is
     ' False.
@@ -145,7 +145,7 @@ Public Class frmWatcherMain
 
     Call pAppIni()
 
-    Call pGetSaveFormSetting(eGet.eGet, Me, True, False, True)
+    Call basServerWatcher.pGetSaveFormSetting(eGet.eGet, Me, True, False, True)
 
     '----------ビューアを探してみる----------
     pRetVal = pChkFileViewer()
@@ -1258,7 +1258,7 @@ Public Class frmWatcherMain
           pPutAppLog("×:" & mTitle & ".メール通知設定が正しくありません.")
           pPutAppLog(vbTab & "通知は実行できませんでした.")
         Else
-          pRetVal = pSendMail(mInfSys, "aldafenServeWatcher:" & mTitle, mBody, mMsg, 120000)
+          pRetVal = basServerWatcher.pSendMail(mInfSys, "aldafenServeWatcher:" & mTitle, mBody, mMsg, 120000)
           If pRetVal = eRetCode.failed Then
             pPutAppLog("×:" & mTitle & ".メール通知に失敗しました.")
             pPutAppLog(vbTab & mMsg)
@@ -1288,7 +1288,7 @@ Public Class frmWatcherMain
       mBody = "本アプリは正常稼働しております."
       mBody = mBody & vbNewLine & "前回のチェック時間:" & lblPrevTime.Text
       mBody = mBody & vbNewLine & "次回のチェック時間:" & lblNextTime.Text
-      pRetVal = pSendMail(mInfSys, "aldafenServeWatcher:" & mTitle, mBody, mMsg, 120000)
+      pRetVal = basServerWatcher.pSendMail(mInfSys, "aldafenServeWatcher:" & mTitle, mBody, mMsg, 120000)
       If pRetVal = eRetCode.failed Then
         pPutAppLog("×:" & mTitle & ".メール通知に失敗しました.")
         pPutAppLog(vbTab & mMsg)
@@ -1683,12 +1683,12 @@ Public Class frmWatcherMain
 
 
     '設定ファイルを読み込む.
-    Dim mBasePath As String = pGetPath2GalratecAppSettingExeRoute() '基底パス(アプリのパス)
+    Dim mBasePath As String = pGetPath2GalratecAppExeRoute() '基底パス(アプリのパス)
     Dim mPathFile As String = ""
     Dim mBuf As String = ""
     Dim i As Integer = 0
 
-    Call pCreateFolder(mBasePath)
+    Call pCreatePath(mBasePath)
     mPathFile = pAdd_PathFile(mBasePath, "errDisp.log")
 
     If bolGetSave = eGetSave.eGet Then
@@ -1761,14 +1761,14 @@ Public Class frmWatcherMain
     '引数：bolGetSave
     '戻値：なし
     '------------------------------
-    Dim mBasePath As String = pGetPath2GalratecAppSettingExeRoute() '基底パス(アプリのパス)
+    Dim mBasePath As String = pGetPath2GalratecAppExeRoute() '基底パス(アプリのパス)
     Dim mPathFile As String = ""
     Dim mBuf As String = ""
     Dim mBufs() As String = Nothing
     Dim i As Integer = 0
     Dim mServerID As String = ""
 
-    Call pCreateFolder(mBasePath)
+    Call pCreatePath(mBasePath)
     mPathFile = pAdd_PathFile(mBasePath, "errStat.log")
 
     If bolGetSave = eGetSave.eGet Then
@@ -2802,7 +2802,7 @@ Public Class frmWatcherMain
                       strOkNgRowDate2 = ""
                       mbolNgSeizoku = False
                     ElseIf IsDate(mNowSend) Then
-                      mMinutes = DateDiff(DateInterval.Minute, mNowSend, mTimeNow)
+                      mMinutes = DateDiff(DateInterval.Minute, CDate(mNowSend), mTimeNow)
                       ' Resends once the last mail is at least 60 - Interval minutes old. With
                       ' Interval 10 that is 50 minutes. Once one row in this pass is resent, every
                       ' later row that has a mail time is resent as well, so they all share the
@@ -2810,13 +2810,13 @@ Public Class frmWatcherMain
                       If mMinutes >= 60 - mInfSys.Interval Or mCntSendNg > 0 Then
                         mbolOkMail = True
                         If IsDate(mRowNgDate) Then
-                          mMinutes = DateDiff(DateInterval.Minute, mRowNgDate, mTimeNow)
+                          mMinutes = DateDiff(DateInterval.Minute, CDate(mRowNgDate), mTimeNow)
                           strOkNgRowDate2 = "-初回発生時間 " & mRowNgDate & " から" & (mMinutes / 60).ToString("0.00") & " 時間経過しています."
                         Else
                           strOkNgRowDate2 = "-初回発生時間は、" & mRowNgDate
                         End If
                         mCntSendNg = mCntSendNg + 1
-                        mMinutesNg = DateDiff(DateInterval.Minute, mRowNgDate, mTimeNow)
+                        mMinutesNg = DateDiff(DateInterval.Minute, CDate(mRowNgDate), mTimeNow)
                       End If
 
                     End If
@@ -2957,7 +2957,7 @@ Public Class frmWatcherMain
 
       ' The mail columns change only when sending succeeds. After a failed send the rows keep
       ' their old mail time, and the same rules are applied again on the next pass.
-      pRetVal = pSendMail(mInfSys, mSendTitle, mSendBody, mCheck, 120000)
+      pRetVal = basServerWatcher.pSendMail(mInfSys, mSendTitle, mSendBody, mCheck, 120000)
       If pRetVal = eRetCode.failed Then
         mCheck = "メール送信エラーです." & mCheck
         Call pAddListBoxItem(mCheck, LstErr, True, False, False, False, True, False, True)
