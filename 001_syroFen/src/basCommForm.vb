@@ -85,13 +85,25 @@ Const mKEY_KUGI As String = ":"
         If bolRefresh Then objLst.Refresh()
     End Sub
 
+    Private mLabelBefore As New Dictionary(Of Label, Object())
+
     ''' <summary>
     ''' メッセージラベルを表示・非表示にし, 重い処理の前に描画させる.
+    ''' 非表示にする時は, 表示する前の文字と表示状態に戻す.
     ''' </summary>
     Public Sub pShowMessageLabel(objF As Form, objLbl As Label, bolShow As Boolean, strMsg As String, Optional intDoEvents As Integer = 1)
-        objLbl.Text = strMsg
-        objLbl.Visible = bolShow
-        If bolShow Then objLbl.BringToFront()
+        If bolShow Then
+            If Not mLabelBefore.ContainsKey(objLbl) Then mLabelBefore(objLbl) = {objLbl.Text, objLbl.Visible}
+            objLbl.Text = strMsg
+            objLbl.Visible = True
+            objLbl.BringToFront()
+        ElseIf mLabelBefore.ContainsKey(objLbl) Then
+            objLbl.Text = mLabelBefore(objLbl)(0)
+            objLbl.Visible = mLabelBefore(objLbl)(1)
+            mLabelBefore.Remove(objLbl)
+        Else
+            objLbl.Visible = False
+        End If
         objF.Refresh()
         For intLoop As Integer = 1 To intDoEvents
             Application.DoEvents()

@@ -1865,6 +1865,7 @@ Public Class frmWatcherMain
     Timer1.Enabled = False
 
     If bolDelLog Then
+      Call pAppClose()
     End If
 
     lblMessage.Text = "終了処理中です...."
@@ -2048,7 +2049,7 @@ Public Class frmWatcherMain
     Dim mSystemName As String = ""   'SystemName
     '比較項目------終了――
 
-    Dim mCntAll As Integer = 0   '登録件数全件
+    Dim mCntAll As Integer = -1   '登録件数全件
     Dim mVerOutOf As String = ""
 
     '一覧表チェック用Class :: pInfSpread 初期化
@@ -2273,7 +2274,7 @@ Public Class frmWatcherMain
 
     ' UBound is the last index, so one is added: three files give UBound 2, and 3 is shown. Files
     ' that failed to load are counted too.
-    If mCntAll > 0 Then
+    If mCntAll >= 0 Then
       mCntAll = mCntAll + 1
       lblSpreadNum.Text = mCntAll.ToString
     End If

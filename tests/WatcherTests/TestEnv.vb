@@ -46,6 +46,26 @@ Module TestEnv
 		Return lstSeen
 	End Function
 
+	''' <summary>
+	''' Subjects (decoded) of the mails that reached the local SMTP server after datFrom.
+	''' </summary>
+	Public Function MailSubjects(datFrom As Date) As List(Of String)
+		Dim lst As New List(Of String)
+		If Not Directory.Exists("/tmp/watchmail") Then Return lst
+		For Each f In New DirectoryInfo("/tmp/watchmail").GetFiles().Where(Function(x) x.LastWriteTime >= datFrom.AddSeconds(-1))
+			Dim strSub = File.ReadAllLines(f.FullName).FirstOrDefault(Function(l) l.StartsWith("Subject: "))
+			If strSub Is Nothing Then Continue For
+			lst.Add(Text.RegularExpressions.Regex.Replace(strSub.Substring(9), "=\?utf-8\?[QB]\?(.*?)\?=", Function(m) DecodeWord(m), Text.RegularExpressions.RegexOptions.IgnoreCase))
+		Next
+		Return lst
+	End Function
+
+	Private Function DecodeWord(m As Text.RegularExpressions.Match) As String
+		If m.Value.ToUpper.Contains("?B?") Then Return Text.Encoding.UTF8.GetString(Convert.FromBase64String(m.Groups(1).Value))
+		Dim bytes = Text.RegularExpressions.Regex.Replace(m.Groups(1).Value.Replace("_", " "), "=([0-9A-F]{2})", Function(x) ChrW(Convert.ToInt32(x.Groups(1).Value, 16)))
+		Return Text.Encoding.UTF8.GetString(bytes.Select(Function(c) CByte(AscW(c))).ToArray())
+	End Function
+
 	Public Function AllControls(c As Control) As IEnumerable(Of Control)
 		Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(AllControls(x)))
 	End Function
