@@ -1591,7 +1591,7 @@ Module basServerWatcher
 
     Public Function pGetFile2Viewer() As String
 
-        Return pPATH2EXEROUTE & "\" & pFILE_VIEWER
+        Return System.IO.Path.Combine(pPATH2EXEROUTE, pFILE_VIEWER)
     End Function
 
     ''' <summary>

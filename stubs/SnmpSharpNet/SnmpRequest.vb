@@ -5,49 +5,37 @@ Option Strict On
 
 Imports System.Collections
 Imports System.Collections.Generic
+Imports System.Net
 Imports System.Net.Sockets
 
+''' <summary>Each value is the number an SNMP message carries in its version field.</summary>
 Public Enum SnmpVersion
-    Ver1 = 0
     Ver2 = 1
-    Ver3 = 3
 End Enum
 
 ''' <summary>PDU types; each value is the BER tag of that PDU.</summary>
 Public Enum PduType
-    [Get] = &HA0
-    GetNext = &HA1
     Response = &HA2
-    [Set] = &HA3
     GetBulk = &HA5
-    Inform = &HA6
-    V2Trap = &HA7
-    Report = &HA8
 End Enum
 
-Public Class SnmpException
-    Inherits Exception
-    Public Sub New(message As String)
-        MyBase.New(message)
-    End Sub
-End Class
-
-''' <summary>One variable binding: an OID and its value (Null in a request).</summary>
+''' <summary>
+''' One variable binding: an OID and its value, kept as the value's BER tag and raw content
+''' (Null in a request).
+''' </summary>
 Public Class Vb
-    Public Sub New(oid As Oid)
-        Me.New(oid, New Null())
+    Private ReadOnly _oid As Oid
+    Private ReadOnly _valueTag As Byte
+    Private ReadOnly _value As Byte()
+
+    Friend Sub New(oid As Oid, valueTag As Byte, value As Byte())
+        _oid = oid
+        _valueTag = valueTag
+        _value = value
     End Sub
 
-    Public Sub New(oid As Oid, value As AsnType)
-        Me.Oid = oid
-        Me.Value = If(value, New Null())
-    End Sub
-
-    Public Property Oid As Oid
-    Public Property Value As AsnType
-
-    Public Overrides Function ToString() As String
-        Return Oid.ToString() & ": " & Value.ToString()
+    Friend Function Encode() As Byte()
+        Return Tlv(TagSequence, Concat({_oid.Encode(), Tlv(_valueTag, _value)}))
     End Function
 End Class
 
@@ -55,33 +43,14 @@ Public Class VbCollection
     Implements IEnumerable(Of Vb)
     Private ReadOnly _items As New List(Of Vb)
 
+    ''' <summary>Adds a binding for oid with a Null value, as a request carries it.</summary>
     Public Sub Add(oid As Oid)
-        _items.Add(New Vb(oid))
+        _items.Add(New Vb(oid, TagNull, New Byte() {}))
     End Sub
 
-    Public Sub Add(oid As String)
-        _items.Add(New Vb(New Oid(oid)))
-    End Sub
-
-    Public Sub Add(vb As Vb)
+    Friend Sub Add(vb As Vb)
         _items.Add(vb)
     End Sub
-
-    Public Sub Clear()
-        _items.Clear()
-    End Sub
-
-    Public ReadOnly Property Count As Integer
-        Get
-            Return _items.Count
-        End Get
-    End Property
-
-    Default Public ReadOnly Property Item(index As Integer) As Vb
-        Get
-            Return _items(index)
-        End Get
-    End Property
 
     Public Function GetEnumerator() As IEnumerator(Of Vb) Implements IEnumerable(Of Vb).GetEnumerator
         Return _items.GetEnumerator()
@@ -93,150 +62,128 @@ Public Class VbCollection
 End Class
 
 ''' <summary>
-''' A PDU. For GetBulk, NonRepeaters and MaxRepetitions are sent in the places that other
-''' PDUs use for ErrorStatus and ErrorIndex.
+''' A PDU. A GetBulk request sends NonRepeaters and MaxRepetitions in the places where a
+''' response carries error-status and error-index.
 ''' </summary>
 Public Class Pdu
-    Public Sub New()
-        Me.New(PduType.Get)
-    End Sub
-
     Public Sub New(type As PduType)
         Me.Type = type
     End Sub
 
-    Public Property Type As PduType
-    Public Property RequestId As Integer
-    Public Property ErrorStatus As Integer
-    Public Property ErrorIndex As Integer
+    Friend ReadOnly Property Type As PduType
+    Friend Property RequestId As Integer
     Public Property NonRepeaters As Integer
     Public Property MaxRepetitions As Integer
     Public ReadOnly Property VbList As New VbCollection()
 
     Friend Function Encode() As Byte()
-        Dim bulk = (Type = PduType.GetBulk)
         Dim bindings As New List(Of Byte())
         For Each v In VbList
-            bindings.Add(Tlv(TagSequence, Concat({v.Oid.Encode(), v.Value.Encode()})))
+            bindings.Add(v.Encode())
         Next
         Return Tlv(CByte(Type), Concat({
             Tlv(TagInteger, SignedContent(RequestId)),
-            Tlv(TagInteger, SignedContent(If(bulk, NonRepeaters, ErrorStatus))),
-            Tlv(TagInteger, SignedContent(If(bulk, MaxRepetitions, ErrorIndex))),
+            Tlv(TagInteger, SignedContent(NonRepeaters)),
+            Tlv(TagInteger, SignedContent(MaxRepetitions)),
             Tlv(TagSequence, Concat(bindings))}))
     End Function
 
+    ''' <summary>
+    ''' Reads a PDU from a reply. Error-status and error-index are read past: the program looks
+    ''' only at the bindings.
+    ''' </summary>
     Friend Shared Function Decode(tag As Byte, content As Byte()) As Pdu
         Dim r As New BerReader(content)
         Dim p As New Pdu(CType(tag, PduType))
         p.RequestId = CInt(ReadSigned(r.Read(TagInteger)))
-        p.ErrorStatus = CInt(ReadSigned(r.Read(TagInteger)))
-        p.ErrorIndex = CInt(ReadSigned(r.Read(TagInteger)))
+        r.Read(TagInteger) ' error-status
+        r.Read(TagInteger) ' error-index
         Dim list As New BerReader(r.Read(TagSequence))
         While Not list.AtEnd
             Dim vb As New BerReader(list.Read(TagSequence))
-            Dim name = Oid.FromContent(vb.Read(TagOid))
+            Dim name As New Oid(vb.Read(TagOid))
             Dim valueTag As Byte
             Dim valueContent = vb.ReadAny(valueTag)
-            p.VbList.Add(New Vb(name, AsnType.Decode(valueTag, valueContent)))
+            p.VbList.Add(New Vb(name, valueTag, valueContent))
         End While
         Return p
     End Function
 End Class
 
+''' <summary>The community to send. Version has to be set to Ver2 before a request.</summary>
 Public Class AgentParameters
     Public Sub New(community As OctetString)
-        Me.New(SnmpVersion.Ver1, community)
-    End Sub
-
-    Public Sub New(version As SnmpVersion, community As OctetString)
-        Me.Version = version
         Me.Community = community
     End Sub
 
+    Friend ReadOnly Property Community As OctetString
     Public Property Version As SnmpVersion
-    Public Property Community As OctetString
 End Class
 
-Public MustInherit Class SnmpPacket
-    Protected Sub New(version As SnmpVersion)
-        Me.Version = version
-    End Sub
-
-    Public ReadOnly Property Version As SnmpVersion
-    Public Property Community As New OctetString()
-    Public Property Pdu As New Pdu()
-End Class
-
+''' <summary>An SNMP v2c message: version, community and one PDU.</summary>
 Public Class SnmpV2Packet
-    Inherits SnmpPacket
-
-    Public Sub New()
-        MyBase.New(SnmpVersion.Ver2)
+    Private Sub New(pdu As Pdu)
+        Me.Pdu = pdu
     End Sub
 
-    Friend Function Encode() As Byte()
+    Public ReadOnly Property Pdu As Pdu
+
+    Friend Shared Function Encode(community As OctetString, pdu As Pdu) As Byte()
         Return Tlv(TagSequence, Concat({
             Tlv(TagInteger, SignedContent(SnmpVersion.Ver2)),
-            Community.Encode(),
-            Pdu.Encode()}))
+            community.Encode(),
+            pdu.Encode()}))
     End Function
 
-    ''' <summary>Reads a v2c message; anything else throws SnmpException.</summary>
+    ''' <summary>Reads a v2c message; anything else throws FormatException.</summary>
     Friend Shared Function Decode(data As Byte()) As SnmpV2Packet
         Dim msg As New BerReader(New BerReader(data).Read(TagSequence))
-        If ReadSigned(msg.Read(TagInteger)) <> SnmpVersion.Ver2 Then Throw New SnmpException("Not an SNMP v2c message.")
-        Dim packet As New SnmpV2Packet()
-        packet.Community = New OctetString(msg.Read(TagOctetString))
+        If ReadSigned(msg.Read(TagInteger)) <> SnmpVersion.Ver2 Then Throw New FormatException("Not an SNMP v2c message.")
+        msg.Read(TagOctetString) ' community
         Dim tag As Byte
         Dim content = msg.ReadAny(tag)
-        packet.Pdu = Pdu.Decode(tag, content)
-        Return packet
+        Return New SnmpV2Packet(Pdu.Decode(tag, content))
     End Function
 End Class
 
 ''' <summary>An SNMP agent at an address and UDP port, with a timeout (ms) and a retry count.</summary>
 Public Class UdpTarget
-    Implements IDisposable
     Private Shared ReadOnly _random As New Random()
+    Private ReadOnly _remote As IPEndPoint
+    Private ReadOnly _timeout As Integer
+    Private ReadOnly _retry As Integer
     Private _socket As Socket
 
-    Public Sub New(address As System.Net.IPAddress, port As Integer, timeout As Integer, retry As Integer)
-        Me.Address = address
-        Me.Port = port
-        Me.Timeout = timeout
-        Me.Retry = retry
+    Public Sub New(address As IPAddress, port As Integer, timeout As Integer, retry As Integer)
+        _remote = New IPEndPoint(address, port)
+        _timeout = timeout
+        _retry = retry
     End Sub
 
-    Public Property Address As System.Net.IPAddress
-    Public Property Port As Integer
-    Public Property Timeout As Integer
-    Public Property Retry As Integer
-
     ''' <summary>
-    ''' Sends the PDU with the community of param and waits for the matching response. Each of
-    ''' the 1 + Retry attempts waits Timeout ms. No answer at all returns Nothing.
+    ''' Sends the PDU with the community of param and waits for the response with the same
+    ''' request id. Each of the 1 + retry attempts waits timeout ms. No answer at all returns
+    ''' Nothing.
     ''' </summary>
-    Public Function Request(pdu As Pdu, param As AgentParameters) As SnmpPacket
-        If param.Version <> SnmpVersion.Ver2 Then Throw New SnmpException("This stand-in speaks SNMP v2c only.")
+    Public Function Request(pdu As Pdu, param As AgentParameters) As SnmpV2Packet
+        If param.Version <> SnmpVersion.Ver2 Then Throw New NotSupportedException("This stand-in speaks SNMP v2c only.")
         SyncLock _random
             pdu.RequestId = _random.Next(1, Integer.MaxValue)
         End SyncLock
-        Dim outgoing As New SnmpV2Packet() With {.Community = param.Community, .Pdu = pdu}
-        Dim bytes = outgoing.Encode()
-        Dim remote As New System.Net.IPEndPoint(Address, Port)
+        Dim bytes = SnmpV2Packet.Encode(param.Community, pdu)
+        Dim anyAddress = If(_remote.AddressFamily = AddressFamily.InterNetworkV6, IPAddress.IPv6Any, IPAddress.Any)
         If _socket Is Nothing Then
-            _socket = New Socket(Address.AddressFamily, SocketType.Dgram, ProtocolType.Udp)
-            _socket.Bind(New System.Net.IPEndPoint(If(Address.AddressFamily = AddressFamily.InterNetworkV6, System.Net.IPAddress.IPv6Any, System.Net.IPAddress.Any), 0))
+            _socket = New Socket(_remote.AddressFamily, SocketType.Dgram, ProtocolType.Udp)
+            _socket.Bind(New IPEndPoint(anyAddress, 0))
         End If
         Dim buffer(65535) As Byte
-        For attempt = 0 To Math.Max(Retry, 0)
-            _socket.SendTo(bytes, remote)
-            Dim deadline = DateTime.UtcNow.AddMilliseconds(Timeout)
+        For attempt = 0 To Math.Max(_retry, 0)
+            _socket.SendTo(bytes, _remote)
+            Dim deadline = DateTime.UtcNow.AddMilliseconds(_timeout)
             Do
                 Dim left = (deadline - DateTime.UtcNow).TotalMilliseconds
                 If left <= 0 OrElse Not _socket.Poll(CInt(Math.Min(left * 1000, Integer.MaxValue)), SelectMode.SelectRead) Then Exit Do
-                Dim from As System.Net.EndPoint = New System.Net.IPEndPoint(If(Address.AddressFamily = AddressFamily.InterNetworkV6, System.Net.IPAddress.IPv6Any, System.Net.IPAddress.Any), 0)
+                Dim from As EndPoint = New IPEndPoint(anyAddress, 0)
                 Dim n As Integer
                 Try
                     n = _socket.ReceiveFrom(buffer, from)
@@ -262,9 +209,5 @@ Public Class UdpTarget
             _socket.Close()
             _socket = Nothing
         End If
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Close()
     End Sub
 End Class
