@@ -2273,7 +2273,7 @@ Public Class frmWatcherMain
 
     ' UBound is the last index, so one is added: three files give UBound 2, and 3 is shown. Files
     ' that failed to load are counted too.
-    If mCntAll > 0 Then
+    If mCntAll >= 0 Then
       mCntAll = mCntAll + 1
       lblSpreadNum.Text = mCntAll.ToString
     End If
@@ -2424,6 +2424,7 @@ Public Class frmWatcherMain
     Spread.ColumnHeadersHeight = 45
     Spread.ColumnHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
     Spread.RowCount = 0
+    Spread.Columns.Clear() '再初期化時に列が重複しないように
 
 
     ' Columns are added in the order of the mCOL_ constants. Code elsewhere also uses the literal
