@@ -2425,6 +2425,7 @@ Public Class frmWatcherMain
     Spread.ColumnHeadersHeight = 45
     Spread.ColumnHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
     Spread.RowCount = 0
+    Spread.Columns.Clear() '再初期化時に列が重複しないように
 
 
     ' Columns are added in the order of the mCOL_ constants. Code elsewhere also uses the literal
