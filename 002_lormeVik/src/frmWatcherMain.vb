@@ -300,9 +300,9 @@ Public Class frmWatcherMain
     '戻値：なし
     '------------------------------
     If mGetInfo2Run Then Exit Sub
-    Dim mfrmServerinfo As frmServerInfo
+    Dim mfrmServerinfo As frmInfoServer
 
-    mfrmServerinfo = New frmServerInfo()
+    mfrmServerinfo = New frmInfoServer()
 
     ' The grid is reloaded only if pServerInfoEdit became True while the dialog was open. Timer1
     ' stays off meanwhile, so no round starts during editing.
@@ -331,14 +331,14 @@ Public Class frmWatcherMain
     If mGetInfo2Run Then Exit Sub
     If Spread.RowCount = 0 Then Exit Sub
 
-    Dim mfrmServerinfo As frmServerInfo
+    Dim mfrmServerinfo As frmInfoServer
     Dim mServerid As String = ""
 
     ' The ID comes from the hidden ServerID column. Rows without a positive ID are ignored.
     mServerid = pIn2String(Spread(mCOL_SERVERID, Spread.CurrentCell.RowIndex).Value, False, "")
 
     If pIn2Number(mServerid) > 0 Then
-      mfrmServerinfo = New frmServerInfo()
+      mfrmServerinfo = New frmInfoServer()
 
       pServerInfoEdit = False '変更がない状態
       mfrmServerinfo.pServerid = mServerid
