@@ -1029,6 +1029,10 @@ Module basServerWatcher
                     infSv.OutOfTimeToNum = CInt(pIn2Number(infSv.OutOfTimeTo.Replace(mKEY_KUGI, "")))
                     infSv.OutOfTimeFromNum02 = CInt(pIn2Number(infSv.OutOfTimeFrom02.Replace(mKEY_KUGI, "")))
                     infSv.OutOfTimeToNum02 = CInt(pIn2Number(infSv.OutOfTimeTo02.Replace(mKEY_KUGI, "")))
+                    ' Files written before the port keys existed give 0: the services' default ports.
+                    If infSv.Oracle.Port = 0 Then infSv.Oracle.Port = 1521
+                    If infSv.SqlServer.Port = 0 Then infSv.SqlServer.Port = 1433
+                    If infSv.MySql.Port = 0 Then infSv.MySql.Port = 3306
                     ' Colours count as set only when both keys gave a colour (a missing key leaves 0).
                     infSv.bolColorSet = (infSv.objForeColor.ToArgb <> 0 And infSv.objBackColor.ToArgb <> 0)
 

@@ -8,6 +8,8 @@ Partial Public Class frmInfoServer
     Dim mGetData2Run As Boolean = False
     Dim mbolStop As Boolean = False
     Dim mbolEvents As Boolean = False
+    ' SNMP test passed (lblOK_SNMP.Visible reads False while the out-of-hours panel hides PanBase).
+    Dim mbolOKSNMP As Boolean = False
     
     Public pLeft As Integer = 0
     Public pTop As Integer = 0

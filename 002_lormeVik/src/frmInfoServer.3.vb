@@ -66,7 +66,9 @@ Partial Public Class frmInfoServer
         ' Cleared on each load; the flag belongs to basServerWatcher, not to this form.
         basServerWatcher.pServerInfoEdit = False
         Me.mActiveForm = False
-        Me.Width = mWIDTH_MIN
+        ' mWIDTH_MIN fits the designer's font; where the font scales the controls up (Mono), the
+        ' form widens to hold the scaled base panel.
+        Me.Width = Math.Max(mWIDTH_MIN, PanBase.Right + PanBase.Left + Me.Width - Me.ClientSize.Width)
 
         Me.AllowDrop = True
         PanOutOf.Left = 3
@@ -179,9 +181,9 @@ CmdOutOfExit:
 
     Private Sub cmdViewPW_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdViewPW.Click
 
-        ' Clearing the mask character shows the RDP password as typed; nothing here masks it
+        ' Clearing the mask character shows the RDP password as typed; the next click masks it
         ' again.
-        Me.txtPasswordRDP.PasswordChar = ""
+        Me.txtPasswordRDP.PasswordChar = If(Me.txtPasswordRDP.PasswordChar = "*"c, "", "*")
 
     End Sub
 

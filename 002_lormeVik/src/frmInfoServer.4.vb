@@ -501,13 +501,15 @@ exit_cmdPostgre_Click:
 			objPass.Community = txtCommunityNm.Text
 			objPass.strIp = TxtIpAddr.Text.Trim
 			' Hidden before the test so that a pass from an earlier run does not count if this run
-			' fails; ChkForm reads this label.
+			' fails; ChkForm and the save read mbolOKSNMP, set with it.
 			lblOK_SNMP.Visible = False
+			mbolOKSNMP = False
 			
 			basComm.pRetVal = GetSNMP()
 			If basComm.pRetVal = basComm.eRetCode.failed Then GoTo exit_cmdCPU
 			
 			Me.lblOK_SNMP.Visible = True
+			mbolOKSNMP = True
 			
 exit_cmdCPU: 
 			Call basCommForm.pShowMessageLabel(Me, lblMessage, False, "CPUテスト中です...", 3)
@@ -870,7 +872,7 @@ exit_cmdCPU:
 			ctrErr = txtCommunityNm
 			strErr = "SNMP.コミュニティ名が未設定です."
 			
-		ElseIf ChkSNMP.Checked And lblOK_SNMP.Visible = False Then 
+		ElseIf ChkSNMP.Checked And mbolOKSNMP = False Then 
 			ctrErr = txtCommunityNm
 			strErr = "SNMP、接続テストが未実施です."
 

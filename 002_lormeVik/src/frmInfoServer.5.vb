@@ -134,6 +134,7 @@ Partial Public Class frmInfoServer
                     ChkOutOfOracle.Checked = False And
                     ChkOutOfSQLServer.Checked = False And
                     ChkOutOfMySQL.Checked = False And
+                    ChkOutOfPostgre.Checked = False And
                     ChkOutOfEventLog.Checked = False And
                     ChkOutOfCPU.Checked = False And
                     ChkOutOfDisk.Checked = False Then
@@ -397,6 +398,7 @@ Partial Public Class frmInfoServer
 
                 'ラベル使用確認SNMP
                 lblOK_SNMP.Visible = objServer.CPU.bolTest
+                mbolOKSNMP = objServer.CPU.bolTest
 
                 'ラベル作成日
                 lblMakeDate.Text = objServer.MakeDate
@@ -722,7 +724,7 @@ Partial Public Class frmInfoServer
             'ログインデーター
             objServer.CPU.Community = txtCommunityNm.Text
             'OK判定
-            objServer.CPU.bolTest = lblOK_SNMP.Visible
+            objServer.CPU.bolTest = mbolOKSNMP
         End If
 
         '作成日
