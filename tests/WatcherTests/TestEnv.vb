@@ -23,7 +23,7 @@ Module TestEnv
 
 	''' <summary>
 	''' Clicks the button whose text starts with strButton on every message box that opens while
-	''' act runs, and returns the texts of those boxes.
+	''' act runs, and returns the texts of those boxes (with the message, which Mono keeps in msgbox_text).
 	''' </summary>
 	Public Function AnswerBoxes(act As Action, strButton As String) As List(Of String)
 		Dim lstSeen As New List(Of String)
@@ -33,7 +33,7 @@ Module TestEnv
 									 If f.GetType().Name <> "MessageBoxForm" Then Continue For
 									 Dim btn = AllControls(f).OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "").StartsWith(strButton))
 									 If btn Is Nothing Then Continue For
-									 lstSeen.Add(String.Join("|", AllControls(f).Select(Function(c) c.Text)) & "|" & f.Text)
+									 lstSeen.Add(String.Join("|", AllControls(f).Select(Function(c) c.Text)) & "|" & f.Text & "|" & CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(f)))
 									 btn.PerformClick()
 								 Next
 							 End Sub
