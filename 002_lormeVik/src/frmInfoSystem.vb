@@ -328,11 +328,11 @@ Public Class frmInfoSystem
         ElseIf Not pIsNumeric(Me.TxtErrRetryNum.Text) Then
             strFieldFocus = Me.TxtErrRetryNum
             strMsg = "リトライ数に数字以外が設定されています."
-        ElseIf pChkNum2FromTo(Me.TxtErrRetryNum, 1, 9) Then
+        ElseIf pChkNum2FromTo(Me.TxtErrRetryNum.Text, 1, 9) = False Then
             strFieldFocus = Me.TxtErrRetryNum
             strMsg = "リトライ数が範囲外です."
-        ElseIf pChkNum2FromTo(Me.TxtSendHH, 0, 23) Then
-            strFieldFocus = Me.TxtErrRetryNum
+        ElseIf pChkNum2FromTo(Me.TxtSendHH.Text, 0, 23) = False Then
+            strFieldFocus = Me.TxtSendHH
             strMsg = "メール送信時間が範囲外です."
         End If
         If strMsg <> "" Then

@@ -33,7 +33,7 @@ Module TestEnv
 									 If f.GetType().Name <> "MessageBoxForm" Then Continue For
 									 Dim btn = AllControls(f).OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "").StartsWith(strButton))
 									 If btn Is Nothing Then Continue For
-									 lstSeen.Add(String.Join("|", AllControls(f).Select(Function(c) c.Text)) & "|" & f.Text)
+									 lstSeen.Add(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(f) & "|" & String.Join("|", AllControls(f).Select(Function(c) c.Text)) & "|" & f.Text)
 									 btn.PerformClick()
 								 Next
 							 End Sub
