@@ -68,9 +68,6 @@ Public Class frmInfoSystem
         '
         ' 　備考    :
         '-----------------------------------------------------------
-        '以前の位置とかを復元する.
-        basServerWatcher.pGetSaveFormSetting(eGet.eGet, Me, False, False, True)
-
         ' システム情報の読み込み
         GetSystemInfo()
 
@@ -79,9 +76,12 @@ Public Class frmInfoSystem
 
         ' 適度にずらす
         Me.Left = Me.pLeft + 25
-        ' This runs after the saved position is restored, so the offset from the menu's position
-        ' wins. For example, a menu at (100, 50) puts this dialog at (125, 75).
+        ' Until a position is saved, a menu at (100, 50) puts this dialog at (125, 75). A saved
+        ' position, restored below, wins.
         Me.Top = Me.pTop + 25
+
+        '以前の位置とかを復元する.
+        basServerWatcher.pGetSaveFormSetting(eGet.eGet, Me, False, False, True)
 
     End Sub
 
