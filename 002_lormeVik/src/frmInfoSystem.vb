@@ -68,9 +68,6 @@ Public Class frmInfoSystem
         '
         ' 　備考    :
         '-----------------------------------------------------------
-        '以前の位置とかを復元する.
-        basServerWatcher.pGetSaveFormSetting(eGet.eGet, Me, False, False, True)
-
         ' システム情報の読み込み
         GetSystemInfo()
 
@@ -79,9 +76,12 @@ Public Class frmInfoSystem
 
         ' 適度にずらす
         Me.Left = Me.pLeft + 25
-        ' This runs after the saved position is restored, so the offset from the menu's position
-        ' wins. For example, a menu at (100, 50) puts this dialog at (125, 75).
+        ' Until a position is saved, a menu at (100, 50) puts this dialog at (125, 75). A saved
+        ' position, restored below, wins.
         Me.Top = Me.pTop + 25
+
+        '以前の位置とかを復元する.
+        basServerWatcher.pGetSaveFormSetting(eGet.eGet, Me, False, False, True)
 
     End Sub
 
@@ -328,11 +328,11 @@ Public Class frmInfoSystem
         ElseIf Not pIsNumeric(Me.TxtErrRetryNum.Text) Then
             strFieldFocus = Me.TxtErrRetryNum
             strMsg = "リトライ数に数字以外が設定されています."
-        ElseIf pChkNum2FromTo(Me.TxtErrRetryNum, 1, 9) Then
+        ElseIf pChkNum2FromTo(Me.TxtErrRetryNum.Text, 1, 9) = False Then
             strFieldFocus = Me.TxtErrRetryNum
             strMsg = "リトライ数が範囲外です."
-        ElseIf pChkNum2FromTo(Me.TxtSendHH, 0, 23) Then
-            strFieldFocus = Me.TxtErrRetryNum
+        ElseIf pChkNum2FromTo(Me.TxtSendHH.Text, 0, 23) = False Then
+            strFieldFocus = Me.TxtSendHH
             strMsg = "メール送信時間が範囲外です."
         End If
         If strMsg <> "" Then
