@@ -198,7 +198,8 @@ Public Class frmWatcherMain
       ' must come after it so that the one-minute start time wins.
       mMsg = "--自動実行モードで起動しました."
       '起動時始動にされた場合は、１分後に監視を開始する.
-      lblRecoverTime.Text = Format(DateAdd(DateInterval.Minute, 1, Now), "HH:mm:ss")
+      lblRecoverTime.Tag = DateAdd(DateInterval.Minute, 1, Now)
+      lblRecoverTime.Text = Format(lblRecoverTime.Tag, "HH:mm:ss")
     Else
       mMsg = "--通常モードで起動しました."
     End If
@@ -618,6 +619,7 @@ Public Class frmWatcherMain
     Call ChangeWatchSet(False) '監視中にする
 
     pRetVal = StartWatch()
+    Timer1.Enabled = True
 
     CmdStart.Enabled = True
     mWatch2Run = False
@@ -694,9 +696,8 @@ Public Class frmWatcherMain
         '何もせずに終了(処理中につき)
       Else
 
-        ' Compares HH:mm:ss strings. Zero-padded 24-hour text sorts the same way as the times it
-        ' stands for within one day.
-        If lblNextTime.Text < lblTime.Text Then
+        ' Compares the full date and time kept in Tag, so a next time past midnight waits for it.
+        If CDate(lblNextTime.Tag) < Now Then
           '監視タイミング
           lblPrevTime.Text = lblTime.Text '前回処理時間
           mWatch2Run = True '処理実行中
@@ -738,7 +739,7 @@ Public Class frmWatcherMain
         Else
           ' The restart time has been reached. CalcNextTime runs before ChangeWatchSet(True) turns
           ' lblNextTime on, so the first round waits one full Interval.
-          If lblRecoverTime.Text < lblTime.Text Then
+          If CDate(lblRecoverTime.Tag) < Now Then
             '時間です.
             lblRecoverTime.Visible = False
             Call CalcNextTime()
@@ -768,7 +769,8 @@ Public Class frmWatcherMain
     End If
     ' A non-positive Interval is replaced by 10. For example, at 09:00:00 with 10 the label
     ' becomes 09:10:00.
-    lblNextTime.Text = Format(DateAdd(DateInterval.Minute, mInfSys.Interval, Now), "HH:mm:ss")
+    lblNextTime.Tag = DateAdd(DateInterval.Minute, mInfSys.Interval, Now)
+    lblNextTime.Text = Format(lblNextTime.Tag, "HH:mm:ss")
   End Sub
 
   Private Sub CalcRecoverTime()
@@ -783,7 +785,8 @@ Public Class frmWatcherMain
       mInfSys.RecoverInterval = 10
     End If
     ' A non-positive RecoverInterval is replaced by 10 minutes.
-    lblRecoverTime.Text = Format(DateAdd(DateInterval.Minute, mInfSys.RecoverInterval, Now), "HH:mm:ss")
+    lblRecoverTime.Tag = DateAdd(DateInterval.Minute, mInfSys.RecoverInterval, Now)
+    lblRecoverTime.Text = Format(lblRecoverTime.Tag, "HH:mm:ss")
   End Sub
 
   Private Function StartWatch() As eRetCode
@@ -861,7 +864,7 @@ Public Class frmWatcherMain
     '　前回の調査ログファイルを削除する.
     objPopUpEdit.Visible = False
     ' Editing menus stay disabled until the results are imported near the end. Timer1 stays off
-    ' after this returns until Timer1_Tick turns it back on.
+    ' after this returns until the caller (Timer1_Tick or CmdStart_Click) turns it back on.
     objMenuTop2.Enabled = False
     Try
       ' The previous round's result files and their .end markers are removed first. This way
@@ -1085,7 +1088,7 @@ Public Class frmWatcherMain
     Dim mPathTo As String = pGetPath2SerchlogBackUp()
 
     For i = 0 To UBound(strFile)
-      mTmpFile = mPathTo & "\" & pGetFilePathName2FileName(strFile(i))
+      mTmpFile = mPathTo & "\" & Path.GetFileName(strFile(i))
       If File.Exists(mTmpFile) Then
         mTmpFile = mTmpFile & "_" & Format(Now, "yyyyMMddHHmmss")
       End If
@@ -1925,7 +1928,7 @@ Public Class frmWatcherMain
     Dim mMsgErr As String = ""
     Dim mMsg As String = ""
     '-------------------接続オブジェクト-------------------
-    Dim mCommand As New OleDb.OleDbCommand
+    Dim mCommand As OleDb.OleDbCommand = Nothing
     Dim mCN As OleDb.OleDbConnection = Nothing
     '-------------------接続オブジェクト--------------------
 
@@ -1944,6 +1947,7 @@ Public Class frmWatcherMain
         mUserInf.Num = 999
         mUserInf.bolSetCPUInfo = True
 
+        mCommand = New OleDb.OleDbCommand
         mCommand.Connection = mCN
         For i = 0 To mfile2Save.Length - 1
           mbolOk = mCnumeric.pAnalyzeTypePerfLogCPU(mfile2Save(i), mUserInf)
@@ -2474,16 +2478,16 @@ Public Class frmWatcherMain
           objTmp.Visible = False
         Case mCOL_稼働状態, mCOL_NG回数, mCOL_FILESHARE, mCOL_FTP, mCOL_HTTP, mCOL_PING, mCOL_POP3, mCOL_SMTP, mCOL_CPU, mCOL_ORACLE, mCOL_SQLSERVER, mCOL_MYSQL, mCOL_EVENTLOG
           objTmp.Width = mDefaultWidth
-          Spread.Columns(objTmp.Index).CellTemplate.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
+          Spread.Columns(objTmp.Index).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
         Case mCOL_監視対象外
           objTmp.Width = objGraphics.MeasureString(mStr, Me.Font).Width * 1.25
-          Spread.Columns(objTmp.Index).CellTemplate.Style.Alignment = DataGridViewContentAlignment.MiddleLeft
+          Spread.Columns(objTmp.Index).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
         Case mCOL_サーバー名
           objTmp.Width = objGraphics.MeasureString(mStr, Me.Font).Width * 1.25
         Case mCOL_システム名, mCOL_アドレス
           objTmp.Width = objGraphics.MeasureString(mStr, Me.Font).Width * 1.25
         Case Else
-          Spread.Columns(objTmp.Index).CellTemplate.Style.Alignment = DataGridViewContentAlignment.MiddleLeft
+          Spread.Columns(objTmp.Index).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
       End Select
     Next
 
@@ -2760,9 +2764,6 @@ Public Class frmWatcherMain
 
                 '----------イベントログ----------
                 mbolStatNg = SpreadSetStatMoji(mCOL_EVENTLOG, mRowIdx, mInf.EventLog, "EventLog", mCheck)
-                If mbolStatNg Then mBoNg = True
-
-                mbolStatNg = SpreadSetStatMoji(mCOL_CPU, mRowIdx, mInf.statCPU, "CPU", mCheck)
                 If mbolStatNg Then mBoNg = True
 
                 ' Column 5 holds the consecutive NG count carried over from earlier passes and
