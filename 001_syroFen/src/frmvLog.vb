@@ -27,7 +27,7 @@ Public Class frmvLog
 		Else
 
 			basServerWatcher.pGetSaveFormSetting(basServerWatcher.eGet.eSave, _
-			   Me, True, True)
+			   Me, True, False)
 		End If
 	End Sub
 
@@ -201,6 +201,7 @@ Public Class frmvLog
 
 		'ファイルの存在する場所を調べる
 		astrFiles = IO.Directory.GetFiles(strPath)
+		Array.Sort(astrFiles)
 
 		' An empty folder gives UBound of -1, so the loop does not run and the list stays empty.
 		For i = 0 To UBound(astrFiles)

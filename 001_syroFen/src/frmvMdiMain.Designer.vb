@@ -39,7 +39,7 @@ Partial Class frmvMdiMain
         '
         'frmvMdiMain
         '
-        Me.ClientSize = New System.Drawing.Size(600, 450)
+        Me.ClientSize = New System.Drawing.Size(800, 600)
         Me.Controls.Add(Me.LstServerName)
         Me.Controls.Add(Me.StatusStrip1)
         Me.IsMdiContainer = True

@@ -225,7 +225,7 @@ Partial Public Class frmInfoServer
         info.PassWord = Me.TxtFTPPass.Text
 
         ' The text left in strMessage is added to the error shown when the result is not ok.
-        LogOnFTPServer = basFTP.pFtpLogOnAPI(info, strMessage)
+        LogOnFTPServer = basFTP.pFtpLogOn(info, strMessage)
         If LogOnFTPServer = basComm.eRetCode.ok Then
 
             LogOnFTPServer = basComm.eRetCode.ok

@@ -476,6 +476,7 @@ Public Class frmWatcherMain
     ' This Exit reaches FormClosing with a reason other than UserClosing. That close is cancelled
     ' while watching is on.
     bolQuitApplication = True
+    Call basServerWatcher.pGetSaveFormSetting(eGet.eSave, Me, True, False, True)
     Application.Exit()
   End Sub
 

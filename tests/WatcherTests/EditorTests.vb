@@ -234,18 +234,19 @@ Public Class EditorTests
 		Dim strShare = Directory.CreateDirectory(Path.Combine(DataRoot, "share")).FullName
 		Dim f = Editor()
 		f.TxtIpAddr.Text = "127.0.0.1"
-		For Each c In {f.ChkFileShare, f.ChkHTTP, f.ChkPOP3, f.ChkSMTP, f.ChkOracle, f.ChkSQLServer, f.ChkMySQL, f.chkPostgre, f.ChkSNMP}
+		For Each c In {f.ChkFileShare, f.ChkFTP, f.ChkHTTP, f.ChkPOP3, f.ChkSMTP, f.ChkOracle, f.ChkSQLServer, f.ChkMySQL, f.chkPostgre, f.ChkSNMP}
 			c.Checked = True
 		Next
 		f.TxtShare.Text = strShare
 		f.TxtHttp.Text = "http://127.0.0.1:8080/"
+		f.TxtFTPUser.Text = "watch" : f.TxtFTPPass.Text = "watchpw"
 		f.TxtPOP3User.Text = "watch" : f.TxtPOP3Pass.Text = "watchpw" : f.TxtPOP3Port.Text = "110"
 		f.TxtSMTPUser.Text = "x" : f.TxtSMTPPass.Text = "y" : f.TxtSMTPPort.Text = "25"
 		f.TxtOracleUser.Text = "watch" : f.TxtOraclePass.Text = "watchpw" : f.TxtOracleDataSource.Text = "watchdb" : f.TxtOraclePort.Text = "3306"
 		f.TxtMySQLUser.Text = "watch" : f.TxtMySQLPass.Text = "watchpw" : f.TxtMySQLConnectDB.Text = "watchdb"
 		f.TxtPostgreUser.Text = "watch" : f.TxtPostgrePass.Text = "watchpw" : f.TxtPostgreConnectDB.Text = "watchdb"
 		f.TxtSQLServerUser.Text = "sa" : f.TxtSQLServerPass.Text = "pw" : f.TxtSQLServerConnectDB.Text = "master"
-		Dim btns = {f.CmdConnNetFhare, f.CmdHTTP, f.CmdConnPOP, f.CmdConnSMTP, f.CmdConnOra, f.CmdConnMySQL, f.CmdConnPostgre}
+		Dim btns = {f.CmdConnNetFhare, f.CmdConnFTP, f.CmdHTTP, f.CmdConnPOP, f.CmdConnSMTP, f.CmdConnOra, f.CmdConnMySQL, f.CmdConnPostgre}
 		For Each b In btns
 			Assert.Contains("正常", Box(b))
 		Next
@@ -255,7 +256,7 @@ Public Class EditorTests
 
 		f.TxtShare.Text = strShare & "_none"
 		f.TxtHttp.Text = "http://127.0.0.1:8099/"
-		f.TxtPOP3Pass.Text = "bad" : f.TxtSMTPPort.Text = "2525" : f.TxtOraclePass.Text = "bad" : f.TxtMySQLPass.Text = "bad" : f.TxtPostgrePass.Text = "bad"
+		f.TxtFTPPass.Text = "bad" : f.TxtPOP3Pass.Text = "bad" : f.TxtSMTPPort.Text = "2525" : f.TxtOraclePass.Text = "bad" : f.TxtMySQLPass.Text = "bad" : f.TxtPostgrePass.Text = "bad"
 		For Each b In btns
 			Assert.DoesNotContain("正常", Box(b))
 		Next

@@ -58,6 +58,7 @@ Public Class MainTests
 		Assert.True(mMain.lblMessage.Visible)
 		Assert.Equal("システム情報設定を行って下さい.", mMain.lblMessage.Text)
 		mMain.Close()
+		Threading.Thread.Sleep(1100) ' past the mails of the test before
 		Dim datStart = Now
 		WriteFile("lormeVikStart.txt", "")
 		StartMain()
@@ -89,6 +90,20 @@ Public Class MainTests
 		Dim seen = AnswerBoxes(Sub() mMain.Close(), "OK")
 		Assert.Single(seen)
 		Assert.False(mMain.IsDisposed)
+	End Sub
+
+	<Fact>
+	Public Sub MenuEnd_LogsTheCloseAndSavesTheWindowPlace()
+		StartMain()
+		mMain.Location = New Drawing.Point(123, 45)
+		Application.DoEvents()
+		Dim ptBefore = mMain.Location
+		mMain.objMenuEnd.PerformClick()
+		Application.DoEvents()
+		Assert.True(mMain.IsDisposed)
+		Assert.Contains("■正常終了(外部強制終了)■", AppLog())
+		StartMain()
+		Assert.Equal(ptBefore, mMain.Location)
 	End Sub
 
 	Private Function IsViewer(intId As Integer) As Boolean

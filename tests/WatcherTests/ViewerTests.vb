@@ -15,6 +15,7 @@ Public Class ViewerTests
 		WriteFile("ServerInfo\serverinfo_S02.txt", "SERVER_ID:S02" & vbCrLf & "SERVER_NAME:db01" & vbCrLf)
 		WriteFile("LogApp\log_app_" & mToday & ".log", "10:00:00" & vbTab & "アプリ本日" & vbCrLf & "  " & vbCrLf & "10:01:00" & vbTab & "two" & vbCrLf)
 		WriteFile("LogApp\log_app_20261201.log", "old app line" & vbCrLf, #12/1/2026#)
+		WriteFile("LogApp\log_app_20261202.log", "12/02 line" & vbCrLf, #12/2/2026#)
 		WriteFile("LogErr\log_Err_1.log", "err line" & vbCrLf, #11/20/2026#)
 		WriteFile("LogTrn\log_Trn_1.log", "trn line" & vbCrLf)
 		WriteFile("LogSerchBackUp\s1.txt", "SERVERID:S01" & vbCrLf & "SERVERNAME:web01" & vbCrLf & "PING:NG" & vbCrLf)
@@ -49,13 +50,14 @@ Public Class ViewerTests
 		Assert.Equal({"<すべて>", "db01", "web01"}, mMain.LstServerName.Items.Cast(Of String).OrderBy(Function(s) s).ToArray())
 		Assert.Equal(4, Viewer.CmbLogType.Items.Count)
 		Assert.Equal(3, Viewer.CmbServerName.Items.Count)
+		Assert.True(mMain.Controls.OfType(Of MdiClient).Single().ClientRectangle.Contains(Viewer.Bounds), Viewer.Bounds.ToString)
 	End Sub
 
 	<Fact>
 	Public Sub Search_ListsNonEmptyLinesOfFilesWrittenInRange()
 		Assert.Equal({"10:00:00" & vbTab & "アプリ本日", "10:01:00" & vbTab & "two"}, Search(0, Format(Now, "yyyy/MM/dd"), Format(Now, "yyyy/MM/dd")))
-		' From later than To is swapped; the range takes both ends.
-		Assert.Equal(3, Search(0, Format(Now, "yyyy/MM/dd"), "2026/12/01").Count)
+		' From later than To is swapped; the range takes both ends, the days in date order.
+		Assert.Equal({"old app line", "12/02 line", "10:00:00" & vbTab & "アプリ本日", "10:01:00" & vbTab & "two"}, Search(0, Format(Now, "yyyy/MM/dd"), "2026/12/01"))
 		Assert.Equal({"err line"}, Search(1, "2026/11/20", "2026/11/20"))
 		Assert.Equal({"trn line"}, Search(2, Format(Now, "yyyy/MM/dd"), Format(Now, "yyyy/MM/dd")))
 		Assert.Empty(Search(1, "2020/01/01", "2020/01/31"))
@@ -93,6 +95,7 @@ Public Class ViewerTests
 	<Fact>
 	Public Sub WindowPlace_SavedOnCloseAndRestored()
 		Viewer.WindowState = FormWindowState.Normal
+		Search(0, Format(Now, "yyyy/MM/dd"), Format(Now, "yyyy/MM/dd"))
 		Viewer.SetBounds(12, 34, 500, 320)
 		mMain.Close()
 		Dim again As New frmvMdiMain
