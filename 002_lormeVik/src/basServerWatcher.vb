@@ -758,14 +758,15 @@ Module basServerWatcher
             If Not System.IO.File.Exists(strFileName) Then
             Else
                 ' The structure is reset before reading, so fields absent from the file come back
-                ' as Nothing, False or 0, except the newer strings set to "" here. The caller's
+                ' as Nothing, False or 0, except the strings set to "" here. The caller's
                 ' filename is cleared too, because it is not one of the keys.
                 infSv = New pinfServer
                 infSv.VMType = "" : infSv.VMHost = "" : infSv.strPasswordRDP = "" : infSv.strRemoteConnectID = ""
+                infSv.OutOfTimeFrom = "" : infSv.OutOfTimeTo = ""
                 infSv.OutOfTimeFrom02 = "" : infSv.OutOfTimeTo02 = "" : infSv.CPU.Community = ""
                 infSv.Postgre.User = "" : infSv.Postgre.Pass = "" : infSv.Postgre.ConnectDb = ""
+                Dim objFile As System.IO.StreamReader = Nothing
                 Try
-                    Dim objFile As System.IO.StreamReader
                     objFile = New System.IO.StreamReader(strFileName, System.Text.Encoding.GetEncoding("Shift-JIS"))
                     Do
                         '' ファイルから復帰
@@ -1041,6 +1042,8 @@ Module basServerWatcher
 
                 Catch eX As Exception
                     rMsg = "ファイルからのデータ取得エラー" & vbCrLf & eX.Message & "のエラーがありました."
+                    bolRetVal = eRetCode.failed
+                    If objFile IsNot Nothing Then objFile.Close()
                 End Try
             End If
 
@@ -1219,8 +1222,8 @@ Module basServerWatcher
                 rMsg = ex.Message
             End Try
         End If
-        ' On load this can be ok even when rMsg holds an error, because SERVER_NAME may already
-        ' have been read before the exception.
+        ' An error while reading returns failed with rMsg set, even when SERVER_NAME was already
+        ' read.
         pGetSaveServerInfo = bolRetVal
     End Function
 

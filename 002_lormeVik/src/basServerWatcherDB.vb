@@ -76,6 +76,7 @@ Module basServerWatcherDB
 				pRetVal = AppendField2R_DISK(objCat)
 				objCat = Nothing
 				objConnect.Close()
+				pChkTableField = eRetCode.ok
 			Catch ex As Exception
 				strMessage = "pChkTableField.でエラーがありました."
 				strMessage &= vbCrLf & " " & ex.Message

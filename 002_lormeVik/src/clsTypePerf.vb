@@ -132,8 +132,9 @@ Public Class clsTypePerf
         Dim strKeyString As String = mMSG_CPU
         strKeyString = strKeyString.Replace("%%", "%")
 
+        Dim StrFileBat As StreamReader = Nothing
         Try
-            Dim StrFileBat As StreamReader = New StreamReader(strFile, System.Text.Encoding.GetEncoding("Shift-JIS"))
+            StrFileBat = New StreamReader(strFile, System.Text.Encoding.GetEncoding("Shift-JIS"))
             Do
                 strBuff = StrFileBat.ReadLine()
                 ' ReadLine gives Nothing at end of file. Nothing <> "" is False in VB, so the
@@ -170,11 +171,11 @@ Public Class clsTypePerf
                                     ReDim Preserve minfCPU.infCPURow(intRecNum)
                                     minfCPU.infCPURow(intRecNum).strTime = arrData(0).Replace(Chr(34), "")
                                     minfCPU.infCPURow(intRecNum).strCPU = arrData(1).Replace(Chr(34), "")
-                                    ' Keeps the text from index 1 and drops the last four
-                                    ' characters, so a 27-character field becomes 22. A field
-                                    ' shorter than five characters throws, and that ends the
-                                    ' whole parse.
-                                    minfCPU.infCPURow(intRecNum).strTime = minfCPU.infCPURow(intRecNum).strTime.Substring(1, minfCPU.infCPURow(intRecNum).strTime.Length - 5)
+                                    ' The quotes are already gone: this drops the last four
+                                    ' characters (".123", the milliseconds), so a 23-character
+                                    ' field becomes 19. A field shorter than four characters
+                                    ' throws, and that ends the whole parse.
+                                    minfCPU.infCPURow(intRecNum).strTime = minfCPU.infCPURow(intRecNum).strTime.Substring(0, minfCPU.infCPURow(intRecNum).strTime.Length - 4)
                                     ' A time that does not parse leaves datTime as
                                     ' DateTime.MinValue.
                                     If IsDate(minfCPU.infCPURow(intRecNum).strTime) Then
@@ -243,6 +244,7 @@ Public Class clsTypePerf
         Catch ex As Exception
             rinfPerf.rConnect = basServerWatcher.pINT_CONNECT_NG
             rinfPerf.rMsg = ex.Message
+            If StrFileBat IsNot Nothing Then StrFileBat.Close()
         End Try
         Return bolRtn
     End Function

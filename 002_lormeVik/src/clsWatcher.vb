@@ -343,9 +343,9 @@ Public Class clsWatcher
         Dim strHttp As String = ""
         Dim strAddr As String = ""
 
-        ' A URL in Http.http takes priority. An empty one falls back to the bare IpAddr.
+        ' A URL in Http.http takes priority. An empty one falls back to http:// and the IpAddr.
         If IsNull(infSv.Http.http, True) = True Then
-            strAddr = infSv.IpAddr
+            strAddr = "http://" & infSv.IpAddr
         Else
             strAddr = infSv.Http.http
         End If

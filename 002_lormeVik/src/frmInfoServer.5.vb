@@ -43,12 +43,11 @@ Partial Public Class frmInfoServer
         Dim bolJyoGai As Boolean = False
         Dim bolErr As Boolean = False
 
-        ' And binds tighter than Or here. So this is true when Monday all-day is checked, or when
-        ' both all-day boxes of the Tuesday/Wednesday, Thursday/Friday or Saturday/Sunday pairs
-        ' are checked. Any other mix leaves the time fields subject to the range tests below.
-        If ChkOutOfWeekMoAllTime.Checked = True Or
-            ChkOutOfWeekTuAllTime.Checked = True And ChkOutOfWeekWeAllTime.Checked = True Or
-            ChkOutOfWeekThAllTime.Checked = True And ChkOutOfWeekFrAllTime.Checked = True Or
+        ' True only when every day is checked all day. Any other mix leaves the time fields
+        ' subject to the range tests below.
+        If ChkOutOfWeekMoAllTime.Checked = True And
+            ChkOutOfWeekTuAllTime.Checked = True And ChkOutOfWeekWeAllTime.Checked = True And
+            ChkOutOfWeekThAllTime.Checked = True And ChkOutOfWeekFrAllTime.Checked = True And
             ChkOutOfWeekSaAllTime.Checked = True And ChkOutOfWeekSuAllTime.Checked = True Then
             ' With this flag set, every hour and minute range test below is skipped, so any whole
             ' number in the time boxes passes.
@@ -57,22 +56,21 @@ Partial Public Class frmInfoServer
 
         If ChkOutOf.Checked = True Then
 
-            ' The accepted range starts at -1, not 0, so -1 passes as an hour or a minute. The
-            ' tests form one ElseIf chain, so only the first failing field is reported and
-            ' focused.
-            If (intFromHH < -1 Or intFromHH > 23) And bolJyoGai = False Then
+            ' Hours run 0 to 23 and minutes 0 to 59. The tests form one ElseIf chain, so only the
+            ' first failing field is reported and focused.
+            If (intFromHH < 0 Or intFromHH > 23) And bolJyoGai = False Then
                 strMsg = "開始・時が不正です."
                 objTxtBox = TxtFromHH
                 bolErr = True
-            ElseIf (intFromMM < -1 Or intFromMM > 59) And bolJyoGai = False Then
+            ElseIf (intFromMM < 0 Or intFromMM > 59) And bolJyoGai = False Then
                 strMsg = "開始・分が不正です."
                 objTxtBox = TxtFromMM
                 bolErr = True
-            ElseIf (intToHH < -1 Or intToHH > 23) And bolJyoGai = False Then
+            ElseIf (intToHH < 0 Or intToHH > 23) And bolJyoGai = False Then
                 strMsg = "終了・時が不正です."
                 objTxtBox = TxtToHH
                 bolErr = True
-            ElseIf (intToMM < -1 Or intToMM > 59) And bolJyoGai = False Then
+            ElseIf (intToMM < 0 Or intToMM > 59) And bolJyoGai = False Then
                 strMsg = "終了・分が不正です."
                 objTxtBox = TxtToMM
                 bolErr = True
@@ -82,19 +80,19 @@ Partial Public Class frmInfoServer
                 ' and ChkOutOf02 is on.
                 If ChkOutOf02.Checked = True Then
 
-                    If (intFromHH02 < -1 Or intFromHH02 > 23) And bolJyoGai = False Then
+                    If (intFromHH02 < 0 Or intFromHH02 > 23) And bolJyoGai = False Then
                         strMsg = "開始・時(02)が不正です."
                         objTxtBox = TxtFromHH02
                         bolErr = True
-                    ElseIf (intFromMM02 < -1 Or intFromMM02 > 59) And bolJyoGai = False Then
+                    ElseIf (intFromMM02 < 0 Or intFromMM02 > 59) And bolJyoGai = False Then
                         strMsg = "開始・分(02)が不正です."
                         objTxtBox = TxtFromMM02
                         bolErr = True
-                    ElseIf (intToHH02 < -1 Or intToHH02 > 23) And bolJyoGai = False Then
+                    ElseIf (intToHH02 < 0 Or intToHH02 > 23) And bolJyoGai = False Then
                         strMsg = "終了・時(02)が不正です."
                         objTxtBox = TxtToHH02
                         bolErr = True
-                    ElseIf (intToMM02 < -1 Or intToMM02 > 59) And bolJyoGai = False Then
+                    ElseIf (intToMM02 < 0 Or intToMM02 > 59) And bolJyoGai = False Then
                         strMsg = "終了・分(02)が不正です."
                         objTxtBox = TxtToMM02
                         bolErr = True

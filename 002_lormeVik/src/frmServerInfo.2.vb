@@ -305,8 +305,8 @@ Partial Public Class frmServerInfo
         wSys.SMTPAddr = TxtIpAddr.Text
         wSys.SMTPUser = TxtSMTPUser.Text
         wSys.SMTPPass = TxtSMTPPass.Text
-        ' CInt accepts only numeric text. An empty or non-numeric port raises an exception here.
-        wSys.SMTPPort = CInt(TxtSMTPPort.Text)
+        ' An empty or non-numeric port gives 0, which pSendMail takes as the default port.
+        wSys.SMTPPort = CInt(pIn2Number(TxtSMTPPort.Text))
         wSys.ChkSMTPSSL = ChkSMTPSSL.Checked
 
         '送信先にオーナー, 送信元にシステムアドレスをセットする

@@ -148,7 +148,8 @@ Partial Class frmServerInfo
     End Function
     ''' <summary>
     ''' Checks the quiet-period settings only while ChkOutOf is on. Off means ok, with no other
-    ''' checks. The From/To hour and minute ranges are skipped while bolAllWeekOK is set.
+    ''' checks. The From/To hour and minute ranges are skipped only while every day is checked all
+    ''' day (bolAllWeekOK).
     ''' </summary>
     Private Function ChkFormOutOf() As eRetCode
         '----******************************************************************
@@ -175,20 +176,20 @@ Partial Class frmServerInfo
         '--------------------------------------------------------------
         '  ＊除外時間設定
         '--------------------------------------------------------------
-        If (ChkOutOfWeekMoAllTime.Checked Or ChkOutOfWeekTuAllTime.Checked And ChkOutOfWeekWeAllTime.Checked Or ChkOutOfWeekThAllTime.Checked And ChkOutOfWeekFrAllTime.Checked Or ChkOutOfWeekSaAllTime.Checked And ChkOutOfWeekSuAllTime.Checked) Then
+        If (ChkOutOfWeekMoAllTime.Checked And ChkOutOfWeekTuAllTime.Checked And ChkOutOfWeekWeAllTime.Checked And ChkOutOfWeekThAllTime.Checked And ChkOutOfWeekFrAllTime.Checked And ChkOutOfWeekSaAllTime.Checked And ChkOutOfWeekSuAllTime.Checked) Then
             bolAllWeekOK = True
         End If
         If ChkOutOf.Checked = True Then
-            If ((intHH < -1 Or intHH > 23) And bolAllWeekOK = False) Then
+            If ((intHH < 0 Or intHH > 23) And bolAllWeekOK = False) Then
                 strMsg = "開始・時が不正です."
                 ctlTxt = TxtFromHH
-            ElseIf ((intMM < -1 Or intMM > 59) And bolAllWeekOK = False) Then
+            ElseIf ((intMM < 0 Or intMM > 59) And bolAllWeekOK = False) Then
                 strMsg = "開始・分が不正です."
                 ctlTxt = TxtFromMM
-            ElseIf ((intEndHH < -1 Or intEndHH > 23) And bolAllWeekOK = False) Then
+            ElseIf ((intEndHH < 0 Or intEndHH > 23) And bolAllWeekOK = False) Then
                 strMsg = "終了・時が不正です."
                 ctlTxt = TxtToHH
-            ElseIf ((intEndMM < -1 Or intEndMM > 59) And bolAllWeekOK = False) Then
+            ElseIf ((intEndMM < 0 Or intEndMM > 59) And bolAllWeekOK = False) Then
                 strMsg = "終了・分が不正です."
                 ctlTxt = TxtToMM
             ElseIf ChkOutOfWeekMo.Checked = False And ChkOutOfWeekTu.Checked = False _
@@ -209,7 +210,7 @@ Partial Class frmServerInfo
              And ChkOutOfHTTP.Checked = False And ChkOutOfOracle.Checked = False _
              And ChkOutOfPING.Checked = False And ChkOutOfPOP3.Checked = False _
              And ChkOutOfSMTP.Checked = False And ChkOutOfSQLServer.Checked = False _
-             And ChkOutOfEventLog.Checked = False _
+             And ChkOutOfMySQL.Checked = False And ChkOutOfEventLog.Checked = False _
              And ChkOutOfCPU.Checked = False Then
                 ' At least one of the listed check types must be chosen to be paused.
                 strMsg = "除外対象が未設定です"

@@ -2227,20 +2227,6 @@ Public Class frmWatcherMain
           Spread(mCOL_MYSQL, mRowIdx).Value = GetChecked2Mark(mInf.MySql.Checked)
           Spread(mCOL_EVENTLOG, mRowIdx).Value = GetChecked2Mark(mInf.EventLog.Checked)
 
-          ' mInfSp collects checks only from rows added or changed in this pass. The column
-          ' visibility set below depends on those rows alone.
-          If mInf.FileShare.Checked Then mInfSp.FileShare.Checked = True
-          If mInf.Ftp.Checked Then mInfSp.Ftp.Checked = True
-          If mInf.Http.Checked Then mInfSp.Http.Checked = True
-          If mInf.Ping.Checked Then mInfSp.Ping.Checked = True
-          If mInf.Pop3.Checked Then mInfSp.Pop3.Checked = True
-          If mInf.SMTP.Checked Then mInfSp.SMTP.Checked = True
-          If mInf.CPU.Checked Then mInfSp.CPU.Checked = True
-          If mInf.Oracle.Checked Then mInfSp.Oracle.Checked = True
-          If mInf.SqlServer.Checked Then mInfSp.SqlServer.Checked = True
-          If mInf.MySql.Checked Then mInfSp.MySql.Checked = True
-          If mInf.EventLog.Checked Then mInfSp.EventLog.Checked = False
-
           If mInf.OutOfOn.Checked = False Then
             mVerOutOf = ""
           Else
@@ -2248,6 +2234,20 @@ Public Class frmWatcherMain
           End If
           Spread(mCOL_監視対象外, mRowIdx).Value = mVerOutOf
         End If
+
+        ' mInfSp collects checks from every server read in this pass, changed or not. The column
+        ' visibility set below depends on all of them.
+        If mInf.FileShare.Checked Then mInfSp.FileShare.Checked = True
+        If mInf.Ftp.Checked Then mInfSp.Ftp.Checked = True
+        If mInf.Http.Checked Then mInfSp.Http.Checked = True
+        If mInf.Ping.Checked Then mInfSp.Ping.Checked = True
+        If mInf.Pop3.Checked Then mInfSp.Pop3.Checked = True
+        If mInf.SMTP.Checked Then mInfSp.SMTP.Checked = True
+        If mInf.CPU.Checked Then mInfSp.CPU.Checked = True
+        If mInf.Oracle.Checked Then mInfSp.Oracle.Checked = True
+        If mInf.SqlServer.Checked Then mInfSp.SqlServer.Checked = True
+        If mInf.MySql.Checked Then mInfSp.MySql.Checked = True
+        If mInf.EventLog.Checked Then mInfSp.EventLog.Checked = True
 
       Next
 

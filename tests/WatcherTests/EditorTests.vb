@@ -159,6 +159,37 @@ Public Class EditorTests
 		Assert.Contains("VM_TYPE:-" & vbCrLf, strSaved)
 		Assert.Contains("MYSQL_PORT:3306" & vbCrLf, strSaved)
 		Assert.Contains("MAKE_DATE:2020/01/01 00:00:00" & vbCrLf, strSaved)
+
+		' A file saved before the exclusion-time keys existed loads without an error.
+		WriteFile("ServerInfo\serverinfo_20200101000001.txt", "SERVER_ID:20200101000001" & vbCrLf & "SERVER_NAME:old02" & vbCrLf)
+		inf.ServerId = "20200101000001"
+		Assert.Equal(basComm.eRetCode.ok, basServerWatcher.pGetSaveServerInfo(basServerWatcher.eGet.eGet, inf, strMsg))
+		Assert.Equal({"", "", "0"}, {strMsg, inf.OutOfTimeFrom, inf.OutOfTimeFromNum.ToString})
+	End Sub
+
+	<Fact>
+	Public Sub Grid_ShowsTheCheckColumnsOfEveryServer_AlsoAfterAnotherIsEdited()
+		Dim f = Editor()
+		f.TxtDisplayName.Text = "ev" : f.ChkFTP.Checked = True : f.TxtFTPUser.Text = "u" : f.TxtFTPPass.Text = "p"
+		f.CmdEdit.PerformClick()
+		' The editor hides the event log check; a file brought in from elsewhere can have it on.
+		Dim strEv = Directory.GetFiles(Path.Combine(DataRoot, "ServerInfo"))(0)
+		File.WriteAllText(strEv, File.ReadAllText(strEv, mSJIS).Replace("EVENTLOG_CHECKED:False", "EVENTLOG_CHECKED:True"), mSJIS)
+		Dim g = Editor()
+		g.lblServerid.Text = "1" : g.TxtDisplayName.Text = "pg" : g.ChkPING.Checked = True
+		g.CmdEdit.PerformClick()
+		Dim main = MainWindow()
+		' Columns FTP, PING and EventLog.
+		Dim Shown = Function() String.Join("", {8, 10, 17}.Select(Function(c) If(main.Spread.Columns(c).Visible, "1", "0")))
+		Assert.Equal("111", Shown())
+		main.Spread.CurrentCell = main.Spread(0, 1)
+		WithDialog(Of frmInfoServer)(Sub() main.objPopUpEdit.PerformClick(),
+			Sub(h)
+				h.TxtDisplayName.Text = "pg2"
+				h.CmdEdit.PerformClick()
+			End Sub)
+		Assert.Equal("pg2", main.Spread(0, 1).Value)
+		Assert.Equal("111", Shown())
 	End Sub
 
 	<Fact>
@@ -182,6 +213,12 @@ Public Class EditorTests
 		Assert.False(f.TxtFromHH.ReadOnly)
 		f.TxtFromHH.Text = "24" : f.TxtFromMM.Text = "0" : f.TxtToHH.Text = "6" : f.TxtToMM.Text = "0"
 		Dim Save = Function() AnswerBoxes(Sub() f.CmdEdit.PerformClick(), "OK")
+		Assert.Contains("開始・時が不正です.", Assert.Single(Save()))
+		' One day checked all day does not free the times of the other days, and -1 is no hour.
+		f.ChkOutOfWeekMoAllTime.Checked = True
+		Assert.Contains("開始・時が不正です.", Assert.Single(Save()))
+		f.ChkOutOfWeekMoAllTime.Checked = False
+		f.TxtFromHH.Text = "-1"
 		Assert.Contains("開始・時が不正です.", Assert.Single(Save()))
 		f.TxtFromHH.Text = "22"
 		f.ChkOutOf02.Checked = True

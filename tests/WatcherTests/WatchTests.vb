@@ -135,6 +135,10 @@ Public Class WatchTests
 							  s.SqlServer.Checked = True : s.SqlServer.User = "sa" : s.SqlServer.Pass = "x" : s.SqlServer.ConnectDb = "master;Connect Timeout=2"
 							  Return s
 						  End Function)
+		Save("5", "ipweb", Function(s)
+								s.Http.Checked = True
+								Return s
+							End Function)
 		Save("4", "badweb", Function(s)
 								 s.Http.Checked = True : s.Http.http = "http://127.0.0.1:8081/"
 								 Return s
@@ -147,18 +151,20 @@ Public Class WatchTests
 		Assert.Equal({"異常", "1", "×", "×", "×", "×", "×", "×", "×"}, {4, 5, 8, 11, 12, 7, 16, 14, 15}.Select(Function(c) Cell("bad", c)))
 		Assert.Equal(Cell("bad", 20), Cell("bad", 6))
 		Assert.Equal({"異常", "×"}, {4, 9}.Select(Function(c) Cell("badweb", c)))
+		' Without a URL the HTTP check asks http:// and the address.
+		Assert.Equal({"正常", "○"}, {4, 9}.Select(Function(c) Cell("ipweb", c)))
 		Dim cols = {"good", "bad"}.Select(Function(n) mMain.Spread.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(0).Value) = n).Cells(4).Style.BackColor.Name)
 		Assert.Equal({"Blue", "Red"}, cols)
 		Assert.Contains(Items(mMain.LstErr), Function(s) s.EndsWith(" : bad : -FileShare-FTP-POP3-SMTP-Oracle-SQLServer-MySql <1>"))
 		Assert.Contains(Items(mMain.LstErr), Function(s) s.EndsWith(" : badweb : -HTTP <1>"))
 		Dim lstLog = Items(mMain.lstLog)
 		Assert.Contains(lstLog, Function(s) s.EndsWith("+調査開始"))
-		Assert.Contains(lstLog, Function(s) s.EndsWith("取込件数            :4"))
+		Assert.Contains(lstLog, Function(s) s.EndsWith("取込件数            :5"))
 		Assert.Contains(lstLog, Function(s) s.EndsWith("エラー件数          :2"))
 		Assert.True(mMain.Timer1.Enabled)
 
 		Assert.Empty(Directory.GetFiles(Sv.pGetPath2TempAppLog()))
-		Assert.Equal(8, Directory.GetFiles(Path.Combine(DataRoot, "LogSerchBackUp")).Length)
+		Assert.Equal(10, Directory.GetFiles(Path.Combine(DataRoot, "LogSerchBackUp")).Length)
 		Dim viewer As New syroFen.frmvMdiMain
 		viewer.Show()
 		Application.DoEvents()
@@ -309,5 +315,13 @@ Public Class WatchTests
 		Assert.Equal({"異常", "×"}, {4, 13}.Select(Function(c) Cell("cpu", c)))
 		Assert.Contains("MDBに接続できませんでした.", Items(mMain.LstErr))
 		Assert.Contains(Items(mMain.LstErr), Function(s) s.EndsWith(" : cpu : -CPU <1>"))
+
+		' typeperf's own log, read once it is written: each row's time, without its milliseconds.
+		Dim strLog = WriteFile("typeperf.txt", "SERVER:127.0.0.1" & vbCrLf & """(PDH-CSV 4.0)"",""\\127.0.0.1\Processor(_Total)\% Processor Time""" & vbCrLf &
+			"""12/15/2026 10:00:01.123"",""12.5""" & vbCrLf & """12/15/2026 10:00:02.456"",""30""" & vbCrLf)
+		Dim inf As New clsWatcher.pUserPass With {.Num = 90, .bolSetCPUInfo = True}
+		Assert.True(New clsTypePerf().pAnalyzeTypePerfLogCPU(strLog, inf))
+		Assert.Equal({#12/15/2026 10:00:01 AM#, #12/15/2026 10:00:02 AM#}, inf.datCPUDateTime)
+		Assert.Equal(30, inf.sgnCPUMax)
 	End Sub
 End Class
