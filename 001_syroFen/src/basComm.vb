@@ -118,7 +118,7 @@ Module basComm
         sb.Append(Trim(strIn))
         intCnt = intLen - Trim(strIn).Length
         If intCnt > 0 Then
-            For i = 0 To intCnt
+            For i = 1 To intCnt
                 sb.Append(" ")
             Next
         End If
@@ -132,7 +132,7 @@ Module basComm
         Dim rtnStr As String = strIn
         intCnt = intLen - Trim(strIn).Length
         If intCnt > 0 Then
-            For i = 0 To intCnt
+            For i = 1 To intCnt
                 rtnStr = " " + rtnStr
             Next
         End If
@@ -252,7 +252,7 @@ Module basComm
                         Exit Do
                     End If
                     temp_Moji = temp_Moji & Mid(inMoji, lngrepP, lngsakiP - lngrepP) & afterMoji
-                    If InStr(lngsakiP + lngbf_MojiSu + 1, inMoji, beforeMoji) = 0 Then
+                    If InStr(lngsakiP + lngbf_MojiSu, inMoji, beforeMoji) = 0 Then
                         If lng_MojiSu >= lngrepP + lngbf_MojiSu Then
                             temp_Moji = temp_Moji & Mid(inMoji, lngsakiP + lngbf_MojiSu)
                         End If
@@ -460,6 +460,7 @@ Module basComm
                 infM.ErrMsg = ex.Message & vbCrLf
             End If
         End Try
+        ms.Dispose()
         Return rtn
     End Function
 
@@ -637,7 +638,7 @@ Module basComm
         Return System.Text.Encoding.GetEncoding("shift-jis").GetByteCount(objstr)
     End Function
 
-    Public Function pIn2Date(ByVal varIn As Object, Optional ByVal strFormat As String = "yyyy/mm/dd") As String
+    Public Function pIn2Date(ByVal varIn As Object, Optional ByVal strFormat As String = "yyyy/MM/dd") As String
         Dim strMsg As String
         If IsNull(varIn) Then
             strMsg = ""
@@ -699,6 +700,8 @@ Module basComm
                 End If
             End If
         End If
+        If rMsg <> "" Then rtn = retCode.faile
+        Return rtn
     End Function
 
     ''' <summary>
@@ -715,6 +718,7 @@ Module basComm
             pc.NextValue()
             ': iterates your variable over to be set equal to NextValue which return
             Dim sysup As Single = pc.NextValue
+            pc.Dispose()
             Dim ts As System.TimeSpan = TimeSpan.FromSeconds(CDbl(sysup.ToString()))
             ' Output is days-hours:minutes, e.g. 93784 seconds gives 01-02:03; over 99 days the
             ' day part grows past two digits. Any failure returns an empty string.

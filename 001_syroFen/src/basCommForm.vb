@@ -373,10 +373,12 @@ Const mKEY_KUGI As String = ":"
                 End Try
             End If
         End If
-        ' Read and write errors are shown in a message box instead of being raised to the caller.
+        ' Read and write errors are shown in a message box instead of being raised to the caller,
+        ' and faile is returned.
         If errMsg <> "" Then
             errMsg = "画面情報読み込み/保存に失敗しました." & vbCrLf & errMsg
             MsgBox(errMsg, 16, "確認")
+            Return retCode.faile
         End If
 
     End Function

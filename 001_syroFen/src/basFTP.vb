@@ -227,7 +227,7 @@ Module basFTP
     ''' <summary>
     ''' ファイルのダウンロード
     ''' </summary>
-    Public Function pFtpGetFileAPI(inf As pInfFtp, rMsg As String) As eRetCode
+    Public Function pFtpGetFileAPI(inf As pInfFtp, ByRef rMsg As String) As eRetCode
         Dim rRet As eRetCode
         rRet = eRetCode.failed
         Dim mstrHost = pGetComputerName()

@@ -801,6 +801,8 @@ pGetPath2FileList_SKIP1:
                 wiInf = pGetFileInfo(wstr, bolWaitMode)
                 If wiInf.retCode = basComm.retCode.ok Then
                     flgGetexec = True
+                Else
+                    flgGetexec = False
                 End If
                 If flgGetexec = True And boltimer = True Then
                     If wiInf.DateWrite.Date > dnow.Date Then

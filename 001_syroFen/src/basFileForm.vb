@@ -23,7 +23,7 @@ Module basFileForm
 
         ' ルートフォルダを指定
         ' デフォルトでDesktop
-        folderDialog.RootFolder = System.Environment.SpecialFolder.DesktopDirectory
+        folderDialog.RootFolder = System.Environment.SpecialFolder.Desktop
 
         ' デフォルトで表示されるフォルダを指定する
         ' 指定しない（空文字）の場合、現在のディレクトリが表示される

@@ -853,6 +853,8 @@ Module basServerWatcher
                 rMsg = ex.Message
             Catch ex As Exception
                 rMsg = ex.Message
+            Finally
+                F.Close()
             End Try
         End If
         '
@@ -1024,6 +1026,8 @@ Module basServerWatcher
                 rMsg = ex.Message
             Catch ex As Exception
                 rMsg = ex.Message
+            Finally
+                F.Close()
             End Try
         End If
         '
@@ -1082,6 +1086,7 @@ Module basServerWatcher
             rMsg = strErr & vbCrLf & "のエラーがありました."
             intRtn = retCode.faile
         End Try
+        smtp.Dispose()
         smtp = Nothing
         pSendMail = intRtn
     End Function

@@ -55,6 +55,7 @@ Module basSystemInfo
 
                 'キーの名前を取得
                 sName = regkeyUnInst.GetValue("DisplayName")
+                regkeyUnInst.Close()
 
                 ' Entries without a DisplayName are skipped.
                 If Not sName Is Nothing Then
@@ -118,6 +119,8 @@ Module basSystemInfo
             End If
 
         Next
+
+        pGetServiceName = If(lngCnt > -1, retCode.ok, retCode.faile)
 
     End Function
 

@@ -133,6 +133,8 @@ Module basWinAPI
         Dim hwnd As IntPtr
 
         hwnd = SHEmptyRecycleBin(Handle, Root, Flags)
+        ' S_OK (0) means the bin was emptied.
+        pDelDustBox = If(hwnd = IntPtr.Zero, retCode.ok, retCode.faile)
 
     End Function
 

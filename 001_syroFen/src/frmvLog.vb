@@ -200,7 +200,14 @@ Public Class frmvLog
 		End If
 
 		'ファイルの存在する場所を調べる
-		astrFiles = IO.Directory.GetFiles(strPath)
+		Try
+			astrFiles = IO.Directory.GetFiles(strPath)
+		Catch ex As Exception
+			' A folder that cannot be made or read is reported and searched as empty, so the
+			' buttons come back and the form can close.
+			MsgBox(ex.Message, MsgBoxStyle.Exclamation)
+			astrFiles = New String() {}
+		End Try
 		Array.Sort(astrFiles)
 
 		' An empty folder gives UBound of -1, so the loop does not run and the list stays empty.

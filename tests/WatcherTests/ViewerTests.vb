@@ -64,6 +64,16 @@ Public Class ViewerTests
 	End Sub
 
 	<Fact>
+	Public Sub Search_FolderThatCannotBeReadIsToldAndTheNextSearchRuns()
+		Directory.Delete(Path.Combine(DataRoot, "LogTrn"), True)
+		WriteFile("LogTrn", "a file where the folder belongs")
+		Dim d As String = Format(Now, "yyyy/MM/dd")
+		Assert.Single(AnswerBoxes(Sub() Search(2, d, d), "OK"))
+		Assert.True(Viewer.CmdFind.Enabled)
+		Assert.Equal({"err line"}, Search(1, "2026/11/20", "2026/11/20"))
+	End Sub
+
+	<Fact>
 	Public Sub SearchInvestigationLog_ByServerAndAllAfterQuestion()
 		Dim d As String = Format(Now, "yyyy/MM/dd")
 		Assert.Contains("PING:NG", Search(3, d, d, "web01"))
