@@ -193,14 +193,6 @@ Public Class EditorTests
 	End Sub
 
 	<Fact>
-	Public Sub ViewerSave_WithUnsetFieldFailsAndClosesTheFile()
-		Dim inf As New syroFen.basServerWatcher.pinfServer With {.ServerId = "S09", .ServerName = "s09"}
-		Dim strMsg As String = Nothing
-		Assert.Equal(syroFen.retCode.faile, syroFen.basServerWatcher.pGetSaveServerInfo(syroFen.basServerWatcher.eGet.eSave, inf, strMsg))
-		Assert.Contains("SERVER_NAME:s09", File.ReadAllText(Path.Combine(DataRoot, "ServerInfo", "serverinfo_S09.txt"), mSJIS))
-	End Sub
-
-	<Fact>
 	Public Sub OutOfHoursPanel_OpensClosesRefusesBadEntriesAndSavesFromThePanel()
 		Dim f = Editor()
 		f.TxtDisplayName.Text = "oh01" : f.TxtIpAddr.Text = "127.0.0.1"

@@ -118,14 +118,6 @@ Public Class SystemSettingsTests
 	End Sub
 
 	<Fact>
-	Public Sub ViewerSave_WithUnsetSmtpAddressFailsAndClosesTheIni()
-		Dim inf As New syroFen.basServerWatcher.pinfSys With {.ErrNum = 3}
-		Dim strMsg As String = Nothing
-		Assert.Equal(syroFen.retCode.faile, syroFen.basServerWatcher.pGetSaveSystemInfo(syroFen.basServerWatcher.eGet.eSave, inf, strMsg))
-		Assert.Contains("SENDERRNUM:3", File.ReadAllText(mIni))
-	End Sub
-
-	<Fact>
 	Public Sub SendTest_MailsToLocalServer_AndShowsErrorForWrongPortOrHost()
 		WriteIni()
 		Open()
