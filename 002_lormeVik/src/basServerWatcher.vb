@@ -554,7 +554,7 @@ Module basServerWatcher
 
         Else
             '' ファイルに保存
-            If System.IO.File.Exists(strIniFile) Then
+            If System.IO.File.Exists(strIniFile) And Not objF.WindowState = FormWindowState.Minimized Then
 
                 '' 既存のiniファイルを削除
                 System.IO.File.Delete(strIniFile)
@@ -566,7 +566,7 @@ Module basServerWatcher
                 End If
             End If
             ' A minimized form is not saved, so its minimized position and size never overwrite
-            ' the last normal values. The old file has already been deleted at this point.
+            ' the last normal values. The old file is then kept as it is.
             If Not objF.WindowState = FormWindowState.Minimized Then
                 '' iniファイルを書き直し
                 Dim objFile As System.IO.StreamWriter

@@ -53,6 +53,7 @@ Module basServerWatcherDB
 				If pRetVal = eRetCode.failed Then
 					strMessage = "指定のファイルが存在していません."
 					strMessage &= vbCrLf & "管理者に連絡してください."
+					MessageBox.Show(strMessage, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 				Else
 					bolOK = True
 				End If
@@ -152,6 +153,7 @@ Module basServerWatcherDB
 					End If
 				Next
 			End If
+			AppendField2R_CPU = eRetCode.ok
 		Catch ex As Exception
 			strMessage = "エラーがありました." & ex.Message
 			MsgBox(strMessage)
@@ -240,6 +242,7 @@ Module basServerWatcherDB
 					End If
 				Next
 			End If
+			AppendField2R_CPUMEMORY = eRetCode.ok
 		Catch ex As Exception
 			strMessage = "エラーがありました." & ex.Message
 			MsgBox(strMessage)
@@ -326,6 +329,7 @@ Module basServerWatcherDB
 					End If
 				Next
 			End If
+			AppendField2R_DISK = eRetCode.ok
 		Catch ex As Exception
 			strMessage = "エラーがありました." & ex.Message
 			MsgBox(strMessage)

@@ -104,10 +104,11 @@ Public Class clsTypePerf
             bolRtn = pAnalyzeTypePerfLogCPU(strFilePerfLog, rinfPerf)
 
             '戻して
-            bolRtnDisconnect = WNetCancelConnection(nr.lpLocalName)
+            bolRtnDisconnect = WNetCancelConnection(nr.lpRemoteName)
 
         Catch ex As Exception
-
+            rinfPerf.rConnect = basServerWatcher.pINT_CONNECT_NG
+            rinfPerf.rMsg = ex.Message
         End Try
         Return bolRtn
     End Function

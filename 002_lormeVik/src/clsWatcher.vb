@@ -112,6 +112,7 @@ Public Class clsWatcher
         Dim strPath As String = pGetPath2TempAppStat()
         Dim strStartFile As String = ""
         Dim intRetryCount As Integer = 0
+        Dim intErrCntPass As Integer = -1
 
         pIntTheradCount += 1
         pIntAllCount += 1
@@ -145,6 +146,7 @@ Public Class clsWatcher
         Call PutLog2StartFile(strStartFile)
 
         Do While 1
+            intErrCntPass = infErr.intErrCnt
             ' One Try wraps every check. An exception escaping any check skips the checks after it
             ' for this pass, and their statuses keep the value from the previous pass.
             Try
@@ -188,10 +190,10 @@ Public Class clsWatcher
             Catch ex As Exception
             End Try
 
-            ' infErr is never reset between passes, so intErrCnt stays -1 only when no check has
-            ' failed in any pass. A clean first pass exits at once. If bolTrunStart is False, no
-            ' check runs, so the log shows every status as "no".
-            If infErr.intErrCnt < 0 Then
+            ' infErr is never reset between passes, so the log keeps the messages of every pass. A
+            ' pass that adds no message ends the loop, so a clean pass exits at once. If
+            ' bolTrunStart is False, no check runs, so the log shows every status as "no".
+            If infErr.intErrCnt = intErrCntPass Then
                 Exit Do
             End If
             intRetryCount += 1
@@ -381,6 +383,7 @@ Public Class clsWatcher
             Call AddErrMsg("HTTPConnectError:" & ex.Message & "のエラーがありました.", rErr)
             Call AddErrMsg(vbTab + "Address:" & infSv.IpAddr, rErr)
         Finally
+            If wres IsNot Nothing Then wres.Close()
             sr = Nothing
             st = Nothing
         End Try
@@ -543,6 +546,7 @@ Public Class clsWatcher
                     porcdCnt = Nothing
                     pomdCnt = Nothing
                 End If
+                pocnnCnt.Dispose()
             End Try
         End If
         Return rtnValue
@@ -762,7 +766,7 @@ Public Class clsWatcher
     ''' <summary>
     ''' サーバーのCPU使用率を取得
     ''' </summary>
-    Private Function TypePerfCPU(infSv As pinfServer, infErr As minfErr) As eStat
+    Private Function TypePerfCPU(infSv As pinfServer, ByRef infErr As minfErr) As eStat
         Dim rtnValue As eStat = eStat.ng
         Dim bolCon As Boolean = False
 
@@ -777,6 +781,7 @@ Public Class clsWatcher
 
         If bolCon = False Then
             rtnValue = eStat.ng
+            Call AddErrMsg("TypePerfCPU:" & infSrv.rMsg & "のエラーがありました.", infErr)
         Else
             rtnValue = eStat.ok
         End If
@@ -812,7 +817,7 @@ Public Class clsWatcher
                 ' unless it starts with "-ERR", which ends at its first CRLF.
                 If ((multiLines) AndAlso Not (data.StartsWith("-ERR"))) OrElse data.EndsWith(vbCrLf) Then
 
-                    If ((multiLines) AndAlso Not (data.EndsWith(vbCrLf & "." & vbCrLf))) Then
+                    If ((multiLines) AndAlso Not (data.StartsWith("-ERR")) AndAlso Not (data.EndsWith(vbCrLf & "." & vbCrLf))) Then
                         Continue Do
                     End If
 

@@ -492,6 +492,7 @@ CmdConnSmtpExit:
             tc.Close()
         End Try
 CmdConnPopExit:
+        tc.Close()
         Call basCommForm.pShowMessageLabel(Me, lblMessage, False, "POP3.テスト中です...", 3)
     End Sub
 

@@ -46,6 +46,7 @@ Partial Public Class frmInfoServer
 			' Opening the connection is the whole test; no query is run, unlike the PostgreSQL
 			' test.
 			objConnectionMySQL.Open()
+			objConnectionMySQL.Close()
 			
 			strMessage = "MySQL.のテストは正常終了しました."
 			MessageBox.Show(Me, strMessage, "確認", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -489,7 +490,7 @@ exit_cmdPostgre_Click:
 		Dim strMess As String = ""
 		
 		If txtCommunityNm.Text.Length = 0 Then
-			strMess = "CPU.ユーザー名が未設定です."
+			strMess = "コミュニティ名が未設定です."
 			MessageBox.Show(Me, strMess, "確認", MessageBoxButtons.OK, MessageBoxIcon.Warning)
 			
 		ElseIf txtCommunityNm.Text.Length = 0 Then
@@ -568,6 +569,7 @@ exit_cmdCPU:
 			strMess = strMess & ControlChars.CrLf & "のエラーがありました."
 			MessageBox.Show(Me, strMess, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 		Finally
+			If objWRes IsNot Nothing Then objWRes.Close()
 			objSr = Nothing
 			objSt = Nothing
 		End Try

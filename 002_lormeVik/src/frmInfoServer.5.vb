@@ -193,6 +193,7 @@ Partial Public Class frmInfoServer
         pRetVal = pGetSaveServerInfo(eGet.eGet, objServer, strMsg)
 
         If pRetVal = eRetCode.failed Then
+            MessageBox.Show(Me, strMsg, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         Else
             ' An exception here stops filling the remaining controls. Those already set keep the
             ' loaded values and the rest keep whatever they showed before.
@@ -506,6 +507,7 @@ Partial Public Class frmInfoServer
 
                 ' Remembers the loaded stop state so a later save can tell whether it changed.
                 mbolStop = ChkStopWatch.Checked
+                intRetCode = eRetCode.ok
 
             Catch ex As Exception
             End Try
@@ -838,6 +840,7 @@ Partial Public Class frmInfoServer
         pRetVal = pGetSaveServerInfo(eGet.eSave, objServer, strMsg)
 
         If pRetVal = eRetCode.failed Then
+            intRetCode = eRetCode.failed
             MessageBox.Show(Me, strMsg, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             TxtDisplayName.Focus()
         Else

@@ -162,7 +162,7 @@ Partial Public Class frmInfoServer
             Finally
 
                 ' The reader is non-Nothing only when ExecuteReader succeeded. So if Open or
-                ' ExecuteReader throws, this block closes and disposes nothing.
+                ' ExecuteReader throws, this block disposes only the connection.
                 If Not IsNothing(objDBDataReader) Then
                     objDBDataReader.Close()
                     objDBCommand.Dispose()
@@ -170,6 +170,7 @@ Partial Public Class frmInfoServer
                     objDBDataReader = Nothing
                     objDBCommand = Nothing
                 End If
+                objDBConnect.Dispose()
             End Try
         End If
 
@@ -525,6 +526,7 @@ Partial Public Class frmInfoServer
         ' chosen colours are copied back.
         Me.Visible = False
         frm.ShowDialog()
+        frm.Dispose()
 
         Me.lblColor.ForeColor = basServerWatcher.pobjColorFore
         Me.lblColor.BackColor = basServerWatcher.pobjColorBack
@@ -602,6 +604,7 @@ Partial Public Class frmInfoServer
             strMessage = "GetSNMP.でエラーがありました."
             strMessage = strMessage & vbNewLine & " " & ex.Message
             MessageBox.Show(Me, strMessage, "確認", MessageBoxButtons.OK, MessageBoxIcon.Hand)
+            target.Close()
         End Try
 
     End Function
@@ -630,7 +633,7 @@ Partial Public Class frmInfoServer
                 msg = "ERR@ERR@ERR@ERR"
                 Exit Do
             End If
-        Loop While stream.DataAvailable OrElse Not ((multiLines AndAlso Not msg.StartsWith("-ERR")) OrElse msg.EndsWith(vbNewLine)) OrElse (multiLines AndAlso Not msg.EndsWith(vbNewLine & "." & vbNewLine))
+        Loop While stream.DataAvailable OrElse Not ((multiLines AndAlso Not msg.StartsWith("-ERR")) OrElse msg.EndsWith(vbNewLine)) OrElse (multiLines AndAlso Not msg.StartsWith("-ERR") AndAlso Not msg.EndsWith(vbNewLine & "." & vbNewLine))
         msgStream.Close()
         ' A reply starting with "-ERR" is turned into an exception. This check runs after the read
         ' loop, so the full error text has been consumed first.

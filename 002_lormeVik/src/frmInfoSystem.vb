@@ -157,8 +157,8 @@ Public Class frmInfoSystem
 
         ' システム情報を更新
         pRetVal = pGetSaveSystemInfo(eGet.eSave, infSys, strMsg)
-        ' On failure the dialog stays open and the entries are kept.
-        If pRetVal = eRetCode.failed Then Exit Sub
+        ' On failure the message is shown, the dialog stays open and the entries are kept.
+        If pRetVal = eRetCode.failed Then MsgBox(strMsg, vbCritical, "確認") : Exit Sub
 
         '
         Me.Close()

@@ -354,6 +354,7 @@ Partial Public Class frmServerInfo
             objConn = objConnBuilder.ToString
             cn.ConnectionString = objConn
             cn.Open()
+            cn.Close()
 
             wMsg = "MYSQLのテストは正常終了しました."
             MessageBox.Show(Me, wMsg, "確認", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
@@ -617,6 +618,7 @@ Partial Public Class frmServerInfo
             wMsg = wMsg & vbCrLf & "のエラーがありました."
             MessageBox.Show(Me, wMsg, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         Finally
+            If scResponse IsNot Nothing Then scResponse.Close()
             scStreamReader = Nothing
             scStream = Nothing
         End Try

@@ -262,7 +262,7 @@ Partial Class frmServerInfo
         mGetData2Run = True
         pRetVal = pGetSaveServerInfo(eGet.eGet, infServer, strMsg)
         If pRetVal = eRetCode.failed Then
-
+            MessageBox.Show(Me, strMsg, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         Else
             ' Any exception here stops filling at that control. The rest keep their earlier
             ' values, and enabling below still runs.
@@ -396,6 +396,7 @@ Partial Class frmServerInfo
                 End If
                 ' Keeps the pause state as loaded, so that a save logs only a real change.
                 mbolStop = ChkStopWatch.Checked
+                rc = eRetCode.ok
             Catch ex As Exception
 
             End Try
@@ -419,7 +420,7 @@ Partial Class frmServerInfo
 '''<summary>
 '''   入力されているフォームデータを該当サーバーデータとしてテキストファイルへ出力する.
 '''</summary>
-'''<returns>   eRetcode(ある値ではない不明)</returns>
+'''<returns>   eRetcode</returns>
 '''<remarks>
 '''</remarks>
 '''<history>
@@ -580,6 +581,7 @@ Partial Class frmServerInfo
             ' Set only after a successful write.
             pServerInfoEdit = True
         End If
+        Return pRetVal
     End Function
     Private Sub SetComboBox()
         With CmbYaku

@@ -207,6 +207,7 @@ Partial Public Class frmServerInfo
                     oDataReader = Nothing
                     oDbCommand = Nothing
                 End If
+                oConnection.Dispose()
 
             End Try
 

@@ -2011,6 +2011,7 @@ Public Class frmWatcherMain
 
 
     Catch ex As Exception
+      mCN.Close()
       mMsgErr = "SaveMDBtoCPU.で処理エラーがありました." & ex.Message
       Call pAddListBoxItem(mMsgErr, LstErr, False, False, True, False, False, False, True)
     End Try
@@ -2492,6 +2493,7 @@ Public Class frmWatcherMain
           Spread.Columns(objTmp.Index).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
       End Select
     Next
+    objGraphics.Dispose()
 
     ' Freezing the status column also freezes every column to its left.
     Spread.Columns(mCOL_稼働状態).Frozen = True
@@ -3081,6 +3083,7 @@ Public Class frmWatcherMain
     End If
 
     If mbolError Then
+      MessageBox.Show(Me, mMsg, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
     Else
       'ファイルを開く(既にファイルがある場合も.)
       Try
