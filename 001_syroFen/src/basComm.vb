@@ -709,7 +709,7 @@ Module basComm
     ''' </summary>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function pGetSyetemUpTime() As String
+    Public Function pGetSystemUpTime() As String
         Dim rtnStr As String = ""
         Try
             Dim pc As New System.Diagnostics.PerformanceCounter("System", "System Up Time")
@@ -732,7 +732,7 @@ Module basComm
     ''' <summary>
     ''' OSが起動してからの分数
     ''' </summary>
-    Public Function pGetSyetemUpMinutes() As Long
+    Public Function pGetSystemUpMinutes() As Long
         Return (Environment.TickCount And Integer.MaxValue) \ 60000
     End Function
 

@@ -250,7 +250,7 @@ Public Class frmWatcherMain
 
       If mInfSys.ChkAutoRun Then
         ' An auto-run start within five minutes of system boot opens minimized.
-        If pGetSyetemUpMinutes() < 5 Then '起動後５分未満なら, 他のアプリが立ち上がる前なので,最小化する.
+        If pGetSystemUpMinutes() < 5 Then '起動後５分未満なら, 他のアプリが立ち上がる前なので,最小化する.
           Me.WindowState = FormWindowState.Minimized
         End If
       End If
