@@ -194,7 +194,7 @@ Const mKEY_KUGI As String = ":"
     ''' Only buttons that are direct children of the form, or of a Panel directly on it, are
     ''' reached. The type name must be exactly "Button", so subclasses are skipped.
     ''' </summary>
-    Public Sub pEnabledCommandBoutton(objF As Form, bolOn As Boolean, _
+    Public Sub pEnabledCommandButton(objF As Form, bolOn As Boolean, _
         Optional bolTagCheck As Boolean = False, _
         Optional bolPanelBt As Boolean = True)
         Dim ctl As Control

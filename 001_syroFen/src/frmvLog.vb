@@ -152,7 +152,7 @@ Public Class frmvLog
 		Dim bolTarget As Boolean = False
 
 		Cursor.Current = Cursors.WaitCursor
-		basCommForm.pEnabledCommandBoutton(Me, False, False, True)
+		basCommForm.pEnabledCommandButton(Me, False, False, True)
 		' Lets the disabled buttons and wait cursor repaint before the blocking file loop.
 		Application.DoEvents()
 
@@ -300,7 +300,7 @@ Public Class frmvLog
 		bolGetData = False
 		Cursor.Current = Cursors.Default
 		objMain.objToolBarLabel.Text = ""
-		basCommForm.pEnabledCommandBoutton(Me, True, False, True)
+		basCommForm.pEnabledCommandButton(Me, True, False, True)
 		Application.DoEvents()
 
 	End Sub

@@ -97,7 +97,7 @@ Partial Public Class frmInfoServer
             Exit Sub
         End If
         mbolEvents = True
-        Call basCommForm.pEnabledCommandBoutton(Me, False, False, True)
+        Call basCommForm.pEnabledCommandButton(Me, False, False, True)
         Call basCommForm.pShowMessageLabel(Me, lblMessage, True, "チェック中...", 3)
         ' Both the base entries and the out-of-service entries must pass before saving, even when
         ' the out-of-service panel was never opened.
@@ -115,7 +115,7 @@ Partial Public Class frmInfoServer
 ' Every path ends here, so the buttons are re-enabled and mbolEvents is cleared whether checking
 ' or saving failed.
 CmdEditExit:
-        Call basCommForm.pEnabledCommandBoutton(Me, True, False, True)
+        Call basCommForm.pEnabledCommandButton(Me, True, False, True)
         Call basCommForm.pShowMessageLabel(Me, lblMessage, False, "チェック中...", 3)
         mbolEvents = False
     End Sub

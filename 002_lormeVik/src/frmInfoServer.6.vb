@@ -21,7 +21,7 @@ Partial Public Class frmInfoServer
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
         ' This call is paired with the one at the end of the method, which passes True as the
         ' first argument. Every path through the method has to reach that closing call.
-        basCommForm.pEnabledCommandBoutton(Me, False, False, True)
+        basCommForm.pEnabledCommandButton(Me, False, False, True)
 
         Try
             ' GetFactory looks the provider up by this invariant name, so it must be registered in
@@ -98,7 +98,7 @@ Partial Public Class frmInfoServer
             MessageBox.Show(Me, strMessage, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End If
         System.Windows.Forms.Cursor.Current = Cursors.Default
-        basCommForm.pEnabledCommandBoutton(Me, True, False, True)
+        basCommForm.pEnabledCommandButton(Me, True, False, True)
     End Function
     Private Function TestSQLServer() As basComm.eRetCode
         TestSQLServer = basComm.eRetCode.failed
@@ -114,7 +114,7 @@ Partial Public Class frmInfoServer
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
         ' This is paired with the closing call at the end, which passes True as the first
         ' argument.
-        basCommForm.pEnabledCommandBoutton(Me, False, False, True)
+        basCommForm.pEnabledCommandButton(Me, False, False, True)
 
         Dim strServerName As String = ""
         ' If the IP box is empty, the display name is used as the server name instead.
@@ -177,7 +177,7 @@ Partial Public Class frmInfoServer
         If blnErr = False Then
             MessageBox.Show(Me, strMessage, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End If
-        basCommForm.pEnabledCommandBoutton(Me, True, False, True)
+        basCommForm.pEnabledCommandButton(Me, True, False, True)
         System.Windows.Forms.Cursor.Current = Cursors.Default
     End Function
 #Region "SQL文作成関数"
@@ -213,7 +213,7 @@ Partial Public Class frmInfoServer
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
         ' This is paired with the closing call at the end, which passes True as the first
         ' argument.
-        basCommForm.pEnabledCommandBoutton(Me, False, False, True)
+        basCommForm.pEnabledCommandButton(Me, False, False, True)
 
         ' The server name falls back to the display name in the same way as in TestSQLServer.
         If basComm.IsNull(Me.TxtIpAddr.Text, True) = True Then
@@ -242,7 +242,7 @@ Partial Public Class frmInfoServer
 
         End If
         System.Windows.Forms.Cursor.Current = Cursors.Default
-        basCommForm.pEnabledCommandBoutton(Me, True, False, True)
+        basCommForm.pEnabledCommandButton(Me, True, False, True)
     End Function
 #End Region
 

@@ -207,7 +207,7 @@ Public Class frmInfoSystem
         ' 項目制御
         Me.lblMessage.Visible = True
         ' The matching call after the send turns the buttons back on and hides the banner.
-        Call pEnabledCommandBoutton(Me, False, False, True)
+        Call pEnabledCommandButton(Me, False, False, True)
         ' Lets the banner and the disabled buttons repaint before the send runs on this thread and
         ' holds the window until it returns.
         Application.DoEvents()
@@ -234,7 +234,7 @@ Public Class frmInfoSystem
 
         ' 項目制御
         Me.lblMessage.Visible = False
-        Call pEnabledCommandBoutton(Me, True, False, True)
+        Call pEnabledCommandButton(Me, True, False, True)
 
     End Sub
 

@@ -23,7 +23,7 @@ Partial Public Class frmServerInfo
         blnErr = False
 
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
-        pEnabledCommandBoutton(Me, False, False, True)
+        pEnabledCommandButton(Me, False, False, True)
 
         'create a factory object for the specific type of database connection  
         'This line will fail if the app.config does not contain the Oracle ADO.NET provider information  
@@ -124,7 +124,7 @@ Partial Public Class frmServerInfo
 
         System.Windows.Forms.Cursor.Current = Cursors.Default
         ' Every path reaches this line, because all exceptions above are caught.
-        pEnabledCommandBoutton(Me, True, False, True)
+        pEnabledCommandButton(Me, True, False, True)
 
     End Function
 
@@ -149,7 +149,7 @@ Partial Public Class frmServerInfo
         bln_OK = False
 
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
-        pEnabledCommandBoutton(Me, False, False, True)
+        pEnabledCommandButton(Me, False, False, True)
 
         ' A filled IP address wins over the server name. The name is used only when IsNull judges
         ' the IP box empty.
@@ -216,7 +216,7 @@ Partial Public Class frmServerInfo
         If blnErr = True Then MessageBox.Show(Me, strMsg, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 
         System.Windows.Forms.Cursor.Current = Cursors.Default
-        pEnabledCommandBoutton(Me, True, False, True)
+        pEnabledCommandButton(Me, True, False, True)
 
     End Function
 
@@ -260,7 +260,7 @@ Partial Public Class frmServerInfo
         blnErr = False
 
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
-        pEnabledCommandBoutton(Me, False, False, True)
+        pEnabledCommandButton(Me, False, False, True)
 
         If IsNull(TxtIpAddr.Text, True) = True Then
             strServerName = TxtServerName.Text
@@ -288,7 +288,7 @@ Partial Public Class frmServerInfo
         If blnErr = True Then MessageBox.Show(Me, strErrMsg, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 
         System.Windows.Forms.Cursor.Current = Cursors.Default
-        pEnabledCommandBoutton(Me, True, False, True)
+        pEnabledCommandButton(Me, True, False, True)
 
     End Function
 
