@@ -753,7 +753,7 @@ Module basComm
 
     Public Function pGetOSVersion(ByVal eReturn As eOsVerReturn) As String
         Dim strMsg As String = System.Environment.OSVersion.VersionString
-        If eReturn = eOsVerReturn.rShout Then
+        If eReturn = eOsVerReturn.rShort Then
             strMsg = UCase(strMsg)
             ' Short form: uppercased, "SERVICE PACK" shortened to "Sp", and everything up to and
             ' including "NT" removed. When "NT" is absent only the first character is dropped.
@@ -765,7 +765,7 @@ Module basComm
 
     Public Enum eOsVerReturn
         rNormal = 0
-        rShout = 1
+        rShort = 1
     End Enum
     Public Enum eGetSave
         eGet = -1
@@ -837,7 +837,7 @@ Module basComm
     ''' faile起動されていない
     ''' </returns>
     ''' <remarks></remarks>
-    Public Function pAppPrevius() As retCode
+    Public Function pAppPrevious() As retCode
         Dim selfName As String = System.Diagnostics.Process.GetCurrentProcess().ProcessName
         ' The count includes this process, so more than one means another process with the same
         ' executable name is running. ok means a copy is already running.

@@ -84,7 +84,7 @@ Module basFTP
         Public FileLocalFull As String              'ローカルのFileFull
         Public FileLocalNm As String                'ローカルのFileNm
         Public GetModeIsAscii As Boolean            'ファイル取得モード Ascii=True Binary:False
-        Public CashOn As Boolean                    'キャッシュモード
+        Public CacheOn As Boolean                   'キャッシュモード
         Public FileToIsFolder As Boolean            'FolderSystem
         Public bolDownLoadOK As Boolean             'ダウンロード 正常終了
         Public bolFileLocalExistence As Boolean     'ローカルに同一ファイル名があるか
@@ -103,7 +103,7 @@ Module basFTP
         Public intIntervalMinute As Integer         'ローカルの最終更新日がｎ分より古かったら再ダウンロード（時間を超過）
     End Structure
     Public Structure pinfFtpFiles
-        Public strFTPSerferFolder As String     ' FTPのSerferのFOLDER
+        Public strFTPServerFolder As String     ' FTPのServerのFOLDER
         Public strFTPFileNm As String           ' ファイル名  サーバー　rFiles(cnt).Name.ToUpper
         Public strLine As String                ' 一行の内容
         Public strDate As String                ' 12 - 03 - 10  03:08PM
@@ -262,7 +262,7 @@ Module basFTP
                 Else
                     TransfarMode = FTP_TRANSFER_TYPE_BINARY
                 End If
-                If Not inf.CashOn Then
+                If Not inf.CacheOn Then
                     TransfarMode = TransfarMode + &H4000000
                 End If
                 If inf.FileToIsFolder Then
@@ -316,7 +316,7 @@ Module basFTP
                 Else
                     TransfarMode = FTP_TRANSFER_TYPE_BINARY
                 End If
-                If Not inf.CashOn Then
+                If Not inf.CacheOn Then
                     TransfarMode = TransfarMode + &H4000000
                 End If
                 If inf.FileToIsFolder Then
@@ -596,7 +596,7 @@ Module basFTP
                 intFTPFileMinute = 0
                 bolAmPmYes = False
 
-                FTPFiles.strFTPSerferFolder = infFTP.FolderServer
+                FTPFiles.strFTPServerFolder = infFTP.FolderServer
                 FTPFiles.strFTPFileNm = rtns(row)
                 FTPFiles.strLine = strLineUpperCase
                 FTPFiles.strDate = "-"

@@ -398,10 +398,10 @@ Module basFile
 
 
     '-----------------------------------
-    'function ... pOpenExploer
-    'ver 0.20 2004/11/28 basFile.pOpenExploer を作成
+    'function ... pOpenExplorer
+    'ver 0.20 2004/11/28 basFile.pOpenExplorer を作成
     '-----------------------------------
-    Public Sub pOpenExploer(ByVal strPath As String)
+    Public Sub pOpenExplorer(ByVal strPath As String)
         If strPath <> "" Then
             Try
                 ' Opens the path with its associated program, which is Explorer for a folder. If
