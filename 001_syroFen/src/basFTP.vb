@@ -230,8 +230,8 @@ Module basFTP
     Public Function pFtpGetFileAPI(inf As pInfFtp, ByRef rMsg As String) As eRetCode
         Dim rRet As eRetCode
         rRet = eRetCode.failed
-        Dim mstrHost = pGetComputerName()
-        If mstrHost = "" Then mstrHost = Nothing
+        Dim strHost = pGetComputerName()
+        If strHost = "" Then strHost = Nothing
 
         If System.IO.File.Exists(inf.FileLocalFull) Then
             Try
@@ -243,11 +243,11 @@ Module basFTP
         Dim lngOpen As Long
         Dim lngResult As Long
         Dim lngService As Long
-        Dim TransfarMode As Long
+        Dim TransferMode As Long
         Dim strFolder As String
         Dim intFindPos As Integer
 
-        lngOpen = InternetOpen(mstrHost, INTERNET_OPEN_TYPE_PRECONFIG, Nothing, Nothing, 0)
+        lngOpen = InternetOpen(strHost, INTERNET_OPEN_TYPE_PRECONFIG, Nothing, Nothing, 0)
         If lngOpen = 0 Then
             rMsg = "InternetOpen:Error=" & Err.LastDllError
         Else
@@ -258,12 +258,12 @@ Module basFTP
                 rMsg = "InternetConnect:GetLastError=" & Err.LastDllError
             Else
                 If inf.GetModeIsAscii Then
-                    TransfarMode = FTP_TRANSFER_TYPE_ASCII
+                    TransferMode = FTP_TRANSFER_TYPE_ASCII
                 Else
-                    TransfarMode = FTP_TRANSFER_TYPE_BINARY
+                    TransferMode = FTP_TRANSFER_TYPE_BINARY
                 End If
                 If Not inf.CacheOn Then
-                    TransfarMode = TransfarMode + &H4000000
+                    TransferMode = TransferMode + INTERNET_FLAG_NO_CACHE_WRITE
                 End If
                 If inf.FileToIsFolder Then
                     intFindPos = InStr(inf.FileServer, ".")
@@ -274,7 +274,7 @@ Module basFTP
                     End If
                 End If
                 mRetVal = FtpGetFile(lngResult, inf.FileServer & vbNullChar, inf.FileLocalFull _
-                        & vbNullChar, True, 0, TransfarMode, 0)
+                        & vbNullChar, True, 0, TransferMode, 0)
                 If mRetVal <> 0 Then
                     rRet = eRetCode.ok
                 Else
@@ -291,16 +291,16 @@ Module basFTP
     ''' </summary>
     Public Function pFtpPutFileAPI(inf As pInfFtp, ByRef rMsg As String) As eRetCode
         pFtpPutFileAPI = eRetCode.failed
-        Dim mstrHost = pGetComputerName()
-        If mstrHost = "" Then mstrHost = Nothing
+        Dim strHost = pGetComputerName()
+        If strHost = "" Then strHost = Nothing
         Dim lngOpen As Long
         Dim lngResult As Long
         Dim lngService As Long
-        Dim TransfarMode As Long
+        Dim TransferMode As Long
         Dim strFolder As String
         Dim intFindPos As Integer
 
-        lngOpen = InternetOpen(mstrHost, INTERNET_OPEN_TYPE_PRECONFIG, Nothing, Nothing, _
+        lngOpen = InternetOpen(strHost, INTERNET_OPEN_TYPE_PRECONFIG, Nothing, Nothing, _
                                 0)
         If lngOpen = 0 Then
             rMsg = "InternetOpen:Error=" & Err.LastDllError
@@ -312,12 +312,12 @@ Module basFTP
                 rMsg = "InternetConnect:" & SetErrAndRaise(Err.LastDllError)
             Else
                 If inf.GetModeIsAscii Then
-                    TransfarMode = FTP_TRANSFER_TYPE_ASCII
+                    TransferMode = FTP_TRANSFER_TYPE_ASCII
                 Else
-                    TransfarMode = FTP_TRANSFER_TYPE_BINARY
+                    TransferMode = FTP_TRANSFER_TYPE_BINARY
                 End If
                 If Not inf.CacheOn Then
-                    TransfarMode = TransfarMode + &H4000000
+                    TransferMode = TransferMode + INTERNET_FLAG_NO_CACHE_WRITE
                 End If
                 If inf.FileToIsFolder Then
                     intFindPos = InStr(inf.FileServer, ".")
@@ -329,7 +329,7 @@ Module basFTP
                 End If
                 mRetVal = FtpPutFile(lngResult, inf.FileLocalFull & vbNullChar, _
                         inf.FileServer & vbNullChar, _
-                        TransfarMode, 0)
+                        TransferMode, 0)
                 If mRetVal <> 0 Then
                     pFtpPutFileAPI = eRetCode.ok
                 Else
@@ -378,14 +378,12 @@ Module basFTP
 
     Private Function GetMessageFromDll(lngDllError As Long, strDllName As String) As String
         On Error Resume Next
-        Dim Ret As String
-        Ret = ""
         Dim lngFlags As Integer
         Dim lngModule As Integer
         Dim lngReturn As Integer
 
         Dim strMsg As String
-        strMsg = New String(vbNullChar, FORMAT_MESSAGE_FROM_STRING)
+        strMsg = New String(vbNullChar, 1024)
         lngFlags = FORMAT_MESSAGE_IGNORE_INSERTS Or _
                    FORMAT_MESSAGE_FROM_SYSTEM Or FORMAT_MESSAGE_ARGUMENT_ARRAY
 
@@ -407,8 +405,7 @@ Module basFTP
         Else
             strMsg = ""
         End If
-        Ret = strMsg
-        GetMessageFromDll = Ret
+        GetMessageFromDll = strMsg
     End Function
     ''' <summary>
     ''' FTPにログオンできるか確認
@@ -418,13 +415,13 @@ Module basFTP
     ''' <returns>True=OK False=NG</returns>
     Public Function pFtpLogOnAPI(inf As pInfFtp, ByRef rMsg As String) As eRetCode
         pFtpLogOnAPI = eRetCode.failed
-        Dim mstrHost = pGetComputerName()
-        If mstrHost = "" Then mstrHost = Nothing
+        Dim strHost = pGetComputerName()
+        If strHost = "" Then strHost = Nothing
 
         Dim lngOpen As Long
         Dim lngResult As Long
 
-        lngOpen = InternetOpen(mstrHost, INTERNET_OPEN_TYPE_PRECONFIG, Nothing, Nothing, _
+        lngOpen = InternetOpen(strHost, INTERNET_OPEN_TYPE_PRECONFIG, Nothing, Nothing, _
                                 0)
         If lngOpen = 0 Then
             rMsg = "InternetOpen:Error=" & Err.LastDllError
@@ -745,7 +742,7 @@ Module basFTP
             fileStrm.Close()
             resStrm.Close()
             response.Close()
-            rMsg = response.StatusCode.ToString & " : " & response.StatusDescription.ToString
+            rMsg = response.StatusCode.ToString & " : " & response.StatusDescription
             inf.bolDownLoadOK = True
             pFTPGetFileToLocalA = eRetCode.ok
         Catch ex As Exception
