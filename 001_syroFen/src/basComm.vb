@@ -122,8 +122,7 @@ Module basComm
                 sb.Append(" ")
             Next
         End If
-        Dim rtnStr As String = sb.ToString
-        Return rtnStr
+        Return sb.ToString
     End Function
 
     Public Function pAddLeftSpace(ByVal strIn As String, ByVal intLen As Integer) As String
@@ -136,7 +135,6 @@ Module basComm
                 rtnStr = " " + rtnStr
             Next
         End If
-        rtnStr = rtnStr.ToString
         Return rtnStr
     End Function
 
@@ -188,8 +186,7 @@ Module basComm
     End Function
 
     Public Function pIn2Numeric(ByVal varIn As Object) As Double
-        Dim num As Double = pIn2Number(varIn)
-        Return num
+        Return pIn2Number(varIn)
     End Function
 
     Public Function pIn2boolean(ByVal varIn As Object) As Boolean
@@ -408,18 +405,17 @@ Module basComm
         Try
             ' A date becomes the number yyyyMMdd, e.g. 2010/04/01 gives 20100401. Non-dates give
             ' 0.
-            Dim ymd As Double = pIn2Numeric(Format(d, "yyyyMMdd").ToString)
-            Return ymd
+            Return pIn2Numeric(Format(d, "yyyyMMdd"))
         Catch ex As Exception
             Return 0
         End Try
     End Function
 
     Public Sub pSwapA2B(ByRef a As Object, ByRef b As Object)
-        Dim tenmp As Object = Nothing
-        tenmp = a
+        Dim temp As Object = Nothing
+        temp = a
         a = b
-        b = tenmp
+        b = temp
     End Sub
 
     ''' <summary>
@@ -654,8 +650,7 @@ Module basComm
     End Function
 
     Public Function pGetComputerName() As String
-        Dim name As String = System.Environment.MachineName.ToString
-        Return name
+        Return System.Environment.MachineName
     End Function
 
     ''' <summary>
@@ -716,14 +711,12 @@ Module basComm
             ' The first sample is discarded because a performance counter's first NextValue can
             ' read 0; only the second read is used.
             pc.NextValue()
-            ': iterates your variable over to be set equal to NextValue which return
             Dim sysup As Single = pc.NextValue
             pc.Dispose()
-            Dim ts As System.TimeSpan = TimeSpan.FromSeconds(CDbl(sysup.ToString()))
+            Dim ts As System.TimeSpan = TimeSpan.FromSeconds(sysup)
             ' Output is days-hours:minutes, e.g. 93784 seconds gives 01-02:03; over 99 days the
             ' day part grows past two digits. Any failure returns an empty string.
-            Dim strO As String = Format(ts.Days, "00") & "-" & Format(ts.Hours, "00") & ":" & Format(ts.Minutes, "00")
-            rtnStr = strO
+            rtnStr = Format(ts.Days, "00") & "-" & Format(ts.Hours, "00") & ":" & Format(ts.Minutes, "00")
         Catch ex As Exception
         End Try
         Return rtnStr
@@ -793,31 +786,31 @@ Module basComm
     Public Sub pAddArrange2Moji(ByVal strAdd As String, ByRef rArrange() As String)
         Dim i As Integer = 0
         Dim intUbound As Integer = UBound(rArrange)
-        Dim bolAllMacth As Boolean = False
-        Dim bolNullMacth As Boolean = False
+        Dim bolAllMatch As Boolean = False
+        Dim bolNullMatch As Boolean = False
         ' UBound is -1 for a zero-length array.
         If intUbound = -1 Then
-            bolNullMacth = True
+            bolNullMatch = True
         Else
             For i = 0 To UBound(rArrange)
                 ' A blank first element marks the array as unused, so it is replaced by a
                 ' one-element array instead of being extended.
                 If i = 0 Then
                     If IsNull(rArrange(i)) Then
-                        bolNullMacth = True
-                        bolAllMacth = False
+                        bolNullMatch = True
+                        bolAllMatch = False
                         Exit For
                     End If
                 End If
                 ' A string already in the array is not added again.
                 If strAdd = rArrange(i) Then
-                    bolAllMacth = True
+                    bolAllMatch = True
                     Exit For
                 End If
             Next
         End If
-        If bolAllMacth Then Exit Sub
-        If bolNullMacth Then
+        If bolAllMatch Then Exit Sub
+        If bolNullMatch Then
             intUbound = 0
             ' ReDim without Preserve drops whatever the unused array held.
             ReDim rArrange(0)
@@ -866,9 +859,6 @@ Module basComm
         End If
     End Function
 
-    ''' <summary>
-    ''' ErrMsg is filled by pSendMail when sending fails.
-    ''' </summary>
     Public Structure pinfDbSetting
         Public strHostName As String
         Public strUserName As String
@@ -877,6 +867,9 @@ Module basComm
         Public lngPort As Long
     End Structure
 
+    ''' <summary>
+    ''' ErrMsg is filled by pSendMail when sending fails.
+    ''' </summary>
     Public Structure pinfMail
         Public Smtp As String
         '設定ファイルから取得
