@@ -123,9 +123,7 @@ Module basFile
     'ver 0.10 2004/11/15 basFile.pGetPath2AppData を作成()
     '-----------------------------------
     Public Function pGetPath2AppData() As String
-        Dim strPath As String
-        strPath = System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
-        pGetPath2AppData = strPath
+        pGetPath2AppData = System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
     End Function
 
 
@@ -134,9 +132,7 @@ Module basFile
     'ver 0.10 2004/11/15 basFile.pGetPath2DeskTop を作成()
     '-----------------------------------
     Public Function pGetPath2DeskTop() As String
-        Dim strPath As String
-        strPath = System.Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
-        pGetPath2DeskTop = strPath
+        pGetPath2DeskTop = System.Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
     End Function
 
     '-----------------------------------
@@ -144,9 +140,7 @@ Module basFile
     'ver 0.10 2004/11/15 basFile.pGetPath2MyDocuments を作成()
     '-----------------------------------
     Public Function pGetPath2MyDocuments() As String
-        Dim strPath As String
-        strPath = System.Environment.GetFolderPath(Environment.SpecialFolder.Personal)
-        pGetPath2MyDocuments = strPath
+        pGetPath2MyDocuments = System.Environment.GetFolderPath(Environment.SpecialFolder.Personal)
     End Function
 
     '-----------------------------------
@@ -154,9 +148,7 @@ Module basFile
     'ver 0.10 2004/11/15 basFile.pGetPath2Temp を作成()
     '-----------------------------------
     Public Function pGetPath2Temp() As String
-        Dim strPath As String
-        strPath = System.IO.Path.GetTempPath()
-        pGetPath2Temp = strPath
+        pGetPath2Temp = System.IO.Path.GetTempPath()
     End Function
 
     '-----------------------------------
@@ -261,9 +253,7 @@ Module basFile
     'ver 0.10 2004/11/15 basFile.pGetPath2SendTo を作成()
     '-----------------------------------
     Public Function pGetPath2SendTo() As String
-        Dim strPath As String
-        strPath = System.Environment.GetFolderPath(Environment.SpecialFolder.SendTo)
-        pGetPath2SendTo = strPath
+        pGetPath2SendTo = System.Environment.GetFolderPath(Environment.SpecialFolder.SendTo)
     End Function
 
     '-----------------------------------
@@ -271,9 +261,7 @@ Module basFile
     'ver 0.10 2004/11/15 basFile.pGetPath2InternetCache を作成()
     '-----------------------------------
     Public Function pGetPath2InternetCache() As String
-        Dim strPath As String
-        strPath = System.Environment.GetFolderPath(Environment.SpecialFolder.InternetCache)
-        pGetPath2InternetCache = strPath
+        pGetPath2InternetCache = System.Environment.GetFolderPath(Environment.SpecialFolder.InternetCache)
     End Function
 
 
@@ -562,7 +550,7 @@ Module basFile
             ' files instead of ending the whole search.
             Dim strSet() As String = System.IO.Directory.GetFiles(strPath)
             For iFile = 0 To UBound(strSet)
-                wstr = CType(strSet(iFile), String)
+                wstr = strSet(iFile)
                 wiInf = pGetFileInfo(wstr, bolWaitMode)
                 If wiInf.retCode = basComm.retCode.ok Then
                     wFlag = False
@@ -608,20 +596,20 @@ Module basFile
         If bolSubFolder = True Then
             '---Sub Folder Listを取得
             Try
-                For Each pExts As String In System.IO.Directory.GetDirectories(strPath)
-                    Dim wAttributes As System.IO.FileAttributes = File.GetAttributes(pExts)
+                For Each strSubPath As String In System.IO.Directory.GetDirectories(strPath)
+                    Dim wAttributes As System.IO.FileAttributes = File.GetAttributes(strSubPath)
                     If (wAttributes And FileAttributes.Directory) = FileAttributes.Directory Then
                         '再帰処理
-                        mRetVal = pGetPath2FileList(pExts, wInfFiles, sw, bolSubFolder, strExtend, True, bolWaitMode, lblMessage, datWhere)
+                        mRetVal = pGetPath2FileList(strSubPath, wInfFiles, sw, bolSubFolder, strExtend, True, bolWaitMode, lblMessage, datWhere)
                         If mRetVal = basComm.retCode.ok Then
                             wiFile = UBound(wInfFiles)
                         End If
                     Else
                         '再帰ではない ... Folder内ファイルだったら
                         Dim strSet() As String = _
-                        System.IO.Directory.GetFiles(pExts)
+                        System.IO.Directory.GetFiles(strSubPath)
                         For iFile = 0 To UBound(strSet)
-                            wstr = CType(strSet(iFile), String)
+                            wstr = strSet(iFile)
                             wiInf = pGetFileInfo(wstr, bolWaitMode)
                             If wiInf.retCode = basComm.retCode.ok Then
                                 wFlag = False
@@ -692,28 +680,28 @@ pGetPath2FileList_SKIP1:
             rTimeSecond = DateDiff(DateInterval.Second, tStart, tEnd)
         End If
 
-        Dim pStr As basComm.retCode
+        Dim rtn As basComm.retCode
         If bolSaiki = True Then
             If wiFile >= 0 Then
-                pStr = basComm.retCode.ok
+                rtn = basComm.retCode.ok
             Else
-                pStr = basComm.retCode.faile
+                rtn = basComm.retCode.faile
             End If
         Else
             ' A stopped top-level search reports faile, though rInfFiles still holds the files
             ' gathered before the stop.
             If pStopFileSerch = True Then
-                pStr = basComm.retCode.faile
+                rtn = basComm.retCode.faile
             Else
                 If wiFile >= 0 Then
-                    pStr = basComm.retCode.ok
+                    rtn = basComm.retCode.ok
                 Else
-                    pStr = basComm.retCode.faile
+                    rtn = basComm.retCode.faile
                 End If
             End If
         End If
 
-        pGetPath2FileList = pStr
+        pGetPath2FileList = rtn
     End Function
 
 
@@ -797,7 +785,7 @@ pGetPath2FileList_SKIP1:
             ' every subfolder.
             Dim strSet() As String = System.IO.Directory.GetFiles(strPath, strMatchFile)
             For iFile = 0 To UBound(strSet)
-                wstr = CType(strSet(iFile), String)
+                wstr = strSet(iFile)
                 wiInf = pGetFileInfo(wstr, bolWaitMode)
                 If wiInf.retCode = basComm.retCode.ok Then
                     flgGetexec = True
@@ -826,20 +814,20 @@ pGetPath2FileList_SKIP1:
         If bolSubFolder = True Then
             '---Sub Folder Listを取得
             Try
-                For Each pExts As String In System.IO.Directory.GetDirectories(strPath)
-                    Dim wAttributes As System.IO.FileAttributes = File.GetAttributes(pExts)
+                For Each strSubPath As String In System.IO.Directory.GetDirectories(strPath)
+                    Dim wAttributes As System.IO.FileAttributes = File.GetAttributes(strSubPath)
                     If (wAttributes And FileAttributes.Directory) = FileAttributes.Directory Then
                         '再帰処理
-                        mRetVal = pGetPath2MatchFileList(pExts, wInfFiles, sw, bolSubFolder, strMatchFile, True, bolWaitMode, lblMessage, datWhere)
+                        mRetVal = pGetPath2MatchFileList(strSubPath, wInfFiles, sw, bolSubFolder, strMatchFile, True, bolWaitMode, lblMessage, datWhere)
                         If mRetVal = basComm.retCode.ok Then
                             wiFile = UBound(wInfFiles)
                         End If
                     Else
                         '再帰ではない ... Folder内ファイルだったら
                         Dim strSet() As String = _
-                        System.IO.Directory.GetFiles(pExts, strMatchFile)
+                        System.IO.Directory.GetFiles(strSubPath, strMatchFile)
                         For iFile = 0 To UBound(strSet)
-                            wstr = CType(strSet(iFile), String)
+                            wstr = strSet(iFile)
                             wiInf = pGetFileInfo(wstr, bolWaitMode)
 
                             If wiInf.retCode = basComm.retCode.ok Then
@@ -901,26 +889,26 @@ pGetPath2FileList_SKIP1:
             rTimeSecond = DateDiff(DateInterval.Second, tStart, tEnd)
         End If
 
-        Dim pStr As basComm.retCode
+        Dim rtn As basComm.retCode
         If bolSaiki = True Then
             If wiFile >= 0 Then
-                pStr = basComm.retCode.ok
+                rtn = basComm.retCode.ok
             Else
-                pStr = basComm.retCode.faile
+                rtn = basComm.retCode.faile
             End If
         Else
             If pStopFileSerch = True Then
-                pStr = basComm.retCode.faile
+                rtn = basComm.retCode.faile
             Else
                 If wiFile >= 0 Then
-                    pStr = basComm.retCode.ok
+                    rtn = basComm.retCode.ok
                 Else
-                    pStr = basComm.retCode.faile
+                    rtn = basComm.retCode.faile
                 End If
             End If
         End If
 
-        pGetPath2MatchFileList = pStr
+        pGetPath2MatchFileList = rtn
     End Function
 
 
