@@ -476,17 +476,17 @@ Const mKEY_KUGI As String = ":"
     End Function
     Public Function pGetScreenHeight() As Integer
         Dim ScreenRectangle As System.Drawing.Rectangle
-        Dim intHeigth As Integer
+        Dim intHeight As Integer
 
         Try
             ScreenRectangle = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea
-            intHeigth = ScreenRectangle.Height
+            intHeight = ScreenRectangle.Height
 
         Catch ex As Exception
-            intHeigth = 0
+            intHeight = 0
         End Try
 
-        Return intHeigth
+        Return intHeight
 
     End Function
 End Module

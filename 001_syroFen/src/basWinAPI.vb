@@ -130,11 +130,11 @@ Module basWinAPI
         Dim Root As String = ""
         ' &H1 empties the bin without asking the user to confirm.
         Dim Flags As IntPtr = CType(&H1S, IntPtr)
-        Dim hwnd As IntPtr
+        Dim hResult As IntPtr
 
-        hwnd = SHEmptyRecycleBin(Handle, Root, Flags)
+        hResult = SHEmptyRecycleBin(Handle, Root, Flags)
         ' S_OK (0) means the bin was emptied.
-        pDelDustBox = If(hwnd = IntPtr.Zero, retCode.ok, retCode.faile)
+        pDelDustBox = If(hResult = IntPtr.Zero, retCode.ok, retCode.faile)
 
     End Function
 
@@ -147,7 +147,7 @@ Module basWinAPI
         Dim SnapShotHandle As Integer = 0
         Dim retval As Integer = 0
         Dim ProcessInfo As PROCESSENTRY32 = Nothing
-        Dim PProcessName As String = ""
+        Dim strProcessName As String = ""
         Dim ProcessID As Integer = 0
         Dim bolFirst As Boolean = False
         Dim ret As Integer = 0
@@ -173,16 +173,16 @@ Module basWinAPI
             ' Cuts the name at the first null character, so "a.exe" followed by nulls becomes
             ' "a.exe".
             If InStr(ProcessInfo.FileName, vbNullChar) > 0 Then
-                PProcessName = Left(ProcessInfo.FileName, InStr(ProcessInfo.FileName, vbNullChar) - 1)
+                strProcessName = Left(ProcessInfo.FileName, InStr(ProcessInfo.FileName, vbNullChar) - 1)
             Else
-                PProcessName = pIn2String(ProcessInfo.FileName)
+                strProcessName = pIn2String(ProcessInfo.FileName)
             End If
 
             ProcessID = ProcessInfo.ProcessID
 
             cnt1 = cnt1 + 1
             ReDim Preserve rName(cnt1)
-            rName(cnt1) = PProcessName
+            rName(cnt1) = strProcessName
 
             retval = Process32Next(SnapShotHandle, ProcessInfo)
 
