@@ -1054,12 +1054,12 @@ Module basServerWatcher
         '　メール送信処理
         '
         Dim smtp As New SmtpClient()
-        Dim strHoony As String = Environment.MachineName
+        Dim strComName As String = Environment.MachineName
         '
         ' ボディ追加メッセージ
         '
         strBody = strBody & vbCrLf & "--------------------------------------------------------"
-        strBody = strBody & vbCrLf & "送信コンピュータ:" & strHoony
+        strBody = strBody & vbCrLf & "送信コンピュータ:" & strComName
         strBody = strBody & vbCrLf & "送信日時        :" & Format(Now, "yyyy/MM/dd HH:mm:ss")
         strBody = strBody & vbCrLf & "Application     :" & Application.ProductName
         strBody = strBody & vbCrLf & "Version         :" & pGetAppVersion()

@@ -61,25 +61,25 @@ Public Class frmvLog
 
 		'検索に時間がかかるとき
 
-		Dim bolAns As Integer
+		Dim intAns As Integer
 		Dim msg As String = "調査ログで、<すべて>の検索には時間がかかります."
 		' Defaults to Yes so only the investigation log with every server asks first.
-		bolAns = CInt(vbYes)
+		intAns = CInt(vbYes)
 
 		If CmbLogType.Text = mMSG_SERCH _
 		  AndAlso _
 			CmbServerName.Text = "<すべて>" _
 			Then
 
-			bolAns = MsgBox(msg, MsgBoxStyle.Question + MsgBoxStyle.YesNo, "確認")
-			If bolAns = CInt(vbNo) Then
+			intAns = MsgBox(msg, MsgBoxStyle.Question + MsgBoxStyle.YesNo, "確認")
+			If intAns = CInt(vbNo) Then
 				'実行中止
 				Exit Sub
 			End If
 
 		End If
 
-		If bolAns = CInt(vbYes) Then
+		If intAns = CInt(vbYes) Then
 			' The flag is raised before GetLog so its DoEvents calls cannot start a second search
 			' or let the form close midway.
 			bolGetData = True
@@ -306,11 +306,11 @@ Public Class frmvLog
 	End Sub
 
 	Private Sub CmbLogType_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmbLogType.SelectedIndexChanged
-		Dim strSlectItem As String
+		Dim strSelectItem As String
 
-		strSlectItem = CmbLogType.SelectedItem.ToString
+		strSelectItem = CmbLogType.SelectedItem.ToString
 
-		If strSlectItem = mMSG_SERCH Then
+		If strSelectItem = mMSG_SERCH Then
 			CmbServerName.Enabled = True
 		Else
 			CmbServerName.Enabled = False
@@ -331,7 +331,7 @@ Public Class frmvLog
 	Private Sub TxtDateFrom_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TxtDateFrom.KeyDown
 		Select Case e.KeyCode
 
-			Case System.Windows.Forms.Keys.Enter, System.Windows.Forms.Keys.Enter
+			Case System.Windows.Forms.Keys.Enter
 				'次の項目へ
 				TxtDateTo.Focus()
 
@@ -369,7 +369,7 @@ Public Class frmvLog
 	Private Sub TxtDateTo_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TxtDateTo.KeyDown
 		Select Case e.KeyCode
 
-			Case System.Windows.Forms.Keys.Enter, System.Windows.Forms.Keys.Enter
+			Case System.Windows.Forms.Keys.Enter
 				'次の項目へ
 				TxtDateFrom.Focus()
 
