@@ -78,7 +78,7 @@ Public Class clsWatcher
 
         Public filename As String
 
-        Public intReturyNum As Integer
+        Public intRetryNum As Integer
         Public bolTrunStart As Boolean
     End Structure
 
@@ -94,7 +94,7 @@ Public Class clsWatcher
     Public pintResponseTimeSecond As Integer = 60
     Dim ENCODER As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift-JIS")
 
-    Public pIntTheradCount As Integer
+    Public pIntThreadCount As Integer
     Public pIntAllCount As Integer
 
     Public pbolExit As Boolean
@@ -114,7 +114,7 @@ Public Class clsWatcher
         Dim intRetryCount As Integer = 0
         Dim intErrCntPass As Integer = -1
 
-        pIntTheradCount += 1
+        pIntThreadCount += 1
         pIntAllCount += 1
         '### スレッド起動ファイル 書き込み
         infSv = pinfSv
@@ -159,7 +159,7 @@ Public Class clsWatcher
                         infStat.Pop3 = ReceiveMail(infSv, infErr)
                     End If
                     If infSv.Http.Checked = True Then
-                        infStat.Http = HttpConnct(infSv, infErr)
+                        infStat.Http = HttpConnect(infSv, infErr)
                     End If
                     If infSv.Ftp.Checked = True Then
                         infStat.Ftp = LogOnFTPServer(infSv, infErr)
@@ -200,12 +200,12 @@ Public Class clsWatcher
             If pbolExit = True Then
                 Exit Do
             End If
-            ' intRetryCount is raised before this test, so intReturyNum is the total number of
+            ' intRetryCount is raised before this test, so intRetryNum is the total number of
             ' passes. For example, 3 allows at most three passes, and 0 or 1 allows exactly one.
-            If infSv.intReturyNum <= intRetryCount Then
+            If infSv.intRetryNum <= intRetryCount Then
                 Exit Do
             End If
-            ' This counts only the extra passes. With intReturyNum = 3 and failures every time,
+            ' This counts only the extra passes. With intRetryNum = 3 and failures every time,
             ' ERROR_RETRYCOUNT is logged as 2.
             infStat.ErrRetryCount = infStat.ErrRetryCount + 1
             System.Threading.Thread.Sleep(100)
@@ -217,7 +217,7 @@ Public Class clsWatcher
         ' marker.
         Call DelLog2StartFile(strStartFile)
 
-        pIntTheradCount -= 1
+        pIntThreadCount -= 1
     End Sub
 
 
@@ -260,7 +260,7 @@ Public Class clsWatcher
         Dim rtnValue As eStat = eStat.ng
         Dim data As String = ""
         Dim stream As NetworkStream
-        Dim podPort As Integer = 110
+        Dim popPort As Integer = 110
         Dim strMailServer As String = ""
         Dim COMMAND As String
         Dim cnt As Integer = -1
@@ -279,7 +279,7 @@ Public Class clsWatcher
         End If
         ' For an Integer, Nothing is 0, so an unset port falls back to 110.
         If infSv.Pop3.Port <> Nothing Then
-            podPort = infSv.Pop3.Port
+            popPort = infSv.Pop3.Port
         End If
 
         Dim tcp As TcpClient = New TcpClient()
@@ -288,7 +288,7 @@ Public Class clsWatcher
         tcp.SendTimeout = pintResponseTimeSecond * 1000 / 3
 
         Try
-            tcp.Connect(strMailServer, podPort)
+            tcp.Connect(strMailServer, popPort)
             stream = tcp.GetStream()
 
             data = ReceiveData(stream)
@@ -336,7 +336,7 @@ Public Class clsWatcher
     ''' <summary>
     ''' HTTP接続チェック
     ''' </summary>
-    Private Function HttpConnct(infSv As pinfServer, ByRef rErr As minfErr) As eStat
+    Private Function HttpConnect(infSv As pinfServer, ByRef rErr As minfErr) As eStat
         Dim rtnValue As eStat = eStat.ng
         Dim wreq As System.Net.WebRequest = Nothing
         Dim wres As System.Net.WebResponse = Nothing

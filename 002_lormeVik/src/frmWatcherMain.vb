@@ -934,7 +934,7 @@ Public Class frmWatcherMain
       ' refreshes the label every 100 steps, which is about every 2 seconds.
       For i = 0 To mCnt
         '同時実行スレッド数制限数分増加していたら、しばらく待つ.
-        While mCwatch.pIntTheradCount > mInfSys.ThreadNum
+        While mCwatch.pIntThreadCount > mInfSys.ThreadNum
           mSleep = mSleep + 1
           System.Threading.Thread.Sleep(20)
           If mSleep Mod 100 = 0 Then
@@ -1003,7 +1003,7 @@ Public Class frmWatcherMain
             mCntCPU = mCntCPU + 1
           End If
 
-          .intReturyNum = mInfSys.ErrRetryNum
+          .intRetryNum = mInfSys.ErrRetryNum
           .bolTrunStart = mInfServer(i).bolTrunStart
         End With
         If mCwatch.pinfSv.bolTrunStart Then
@@ -1030,13 +1030,13 @@ Public Class frmWatcherMain
     'Thread終了まで待機(タイムリミットを超えたら、無理矢理終了させるように変更.)
     If mCntWatch > 0 Then
 
-      ' Waits one second per pass until pIntTheradCount reaches 0. Once mTimerLimit seconds have
+      ' Waits one second per pass until pIntThreadCount reaches 0. Once mTimerLimit seconds have
       ' passed, it sets pbolExit, waits one more second and stops waiting. For example,
       ' ResponseTime 120 gives up after about 121 passes.
-      While mCwatch.pIntTheradCount <> 0
+      While mCwatch.pIntThreadCount <> 0
         mTimer = mTimer + 1
         mTimer2 = mTimerLimit - mTimer
-        lblMessage.Text = "スレッド終了待ちです.... 実行中( " & mCwatch.pIntTheradCount.ToString & " ) - あと " & mTimer2.ToString & " 秒待機"
+        lblMessage.Text = "スレッド終了待ちです.... 実行中( " & mCwatch.pIntThreadCount.ToString & " ) - あと " & mTimer2.ToString & " 秒待機"
         Application.DoEvents()
         System.Threading.Thread.Sleep(1000)
 
