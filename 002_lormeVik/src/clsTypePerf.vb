@@ -133,11 +133,11 @@ Public Class clsTypePerf
         Dim strKeyString As String = mMSG_CPU
         strKeyString = strKeyString.Replace("%%", "%")
 
-        Dim StrFileBat As StreamReader = Nothing
+        Dim srFileLog As StreamReader = Nothing
         Try
-            StrFileBat = New StreamReader(strFile, System.Text.Encoding.GetEncoding("Shift-JIS"))
+            srFileLog = New StreamReader(strFile, System.Text.Encoding.GetEncoding("Shift-JIS"))
             Do
-                strBuff = StrFileBat.ReadLine()
+                strBuff = srFileLog.ReadLine()
                 ' ReadLine gives Nothing at end of file. Nothing <> "" is False in VB, so the
                 ' last pass does nothing and the loop then ends.
                 If strBuff <> "" Then
@@ -191,7 +191,7 @@ Public Class clsTypePerf
                                     If minfCPU.infCPURow(intRecNum).sgnCPU > minfCPU.sgnCPUMax Then
                                         minfCPU.sgnCPUMax = minfCPU.infCPURow(intRecNum).sgnCPU
                                     End If
-                                    minfCPU.sgnCPUToal += minfCPU.infCPURow(intRecNum).sgnCPU
+                                    minfCPU.sgnCPUTotal += minfCPU.infCPURow(intRecNum).sgnCPU
                                 End If
                             Else
                                 'CPU測定終了
@@ -209,7 +209,7 @@ Public Class clsTypePerf
             Else
                 rinfPerf.rConnect = basServerWatcher.pINT_CONNECT_OK
                 ' For example, ten samples totalling 250 give an average of 25.
-                minfCPU.sgnCPUAvg = minfCPU.sgnCPUToal / minfCPU.intRowCount
+                minfCPU.sgnCPUAvg = minfCPU.sgnCPUTotal / minfCPU.intRowCount
                 ' The comparison is strictly greater, so a maximum equal to Num still passes.
                 If minfCPU.sgnCPUMax > rinfPerf.Num Then
                     bolRtn = False
@@ -240,12 +240,12 @@ Public Class clsTypePerf
                 End If
 
             End If
-            StrFileBat.Close()
+            srFileLog.Close()
 
         Catch ex As Exception
             rinfPerf.rConnect = basServerWatcher.pINT_CONNECT_NG
             rinfPerf.rMsg = ex.Message
-            If StrFileBat IsNot Nothing Then StrFileBat.Close()
+            If srFileLog IsNot Nothing Then srFileLog.Close()
         End Try
         Return bolRtn
     End Function
@@ -289,7 +289,7 @@ Public Class clsTypePerf
         Public datTimeSt As DateTime
         Public intRowCount As Integer
         Public sgnCPUMax As Single
-        Public sgnCPUToal As Single
+        Public sgnCPUTotal As Single
         Public sgnCPUAvg As Single
     End Structure
     Private Structure minfCPURow
