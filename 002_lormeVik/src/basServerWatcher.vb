@@ -52,7 +52,7 @@ Module basServerWatcher
     Public pbolPcMonitor As Boolean = False
     Public pobjColorFore As Color
     Public pobjColorBack As Color
-    '''
+    ''' <summary>
     ''' ファイル読み込みエンコーダー
     ''' </summary>
     Dim ENCODER As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift-JIS")
@@ -1484,7 +1484,7 @@ Module basServerWatcher
     ''' from the file name and each line holds only HH:mm:ss.
     ''' </summary>
     Public Function pPutAppLog(strMsg As String) As eRetCode
-        Dim meth As eRetCode = eRetCode.failed
+        Dim rtnValue As eRetCode = eRetCode.failed
 
         Dim strFIle As String = "log_app_" & Format(Now, "yyyyMMdd") & ".log"
         Dim strPath As String = pGetPath2LogApp()
@@ -1519,13 +1519,13 @@ Module basServerWatcher
 
                 ' Returns ok only if the line was written and the file closed. All write errors
                 ' are swallowed and give failed.
-                meth = eRetCode.ok
+                rtnValue = eRetCode.ok
             Catch objEx As MissingMethodException
             Catch objEx As Exception
             End Try
         End If
 
-        Return meth
+        Return rtnValue
 
     End Function
 
@@ -1535,7 +1535,7 @@ Module basServerWatcher
     ''' </summary>
     Public Function pPutLog(objLst As Windows.Forms.ListBox, strPath As String, strFileHeader As String, _
                        Optional bolKugiri As Boolean = False, Optional bolClearData As Boolean = True) As eRetCode
-        Dim meth As eRetCode = eRetCode.failed
+        Dim rtnValue As eRetCode = eRetCode.failed
 
         Dim strFIle As String = strFileHeader & Format(Now, "yyyyMMdd") & ".log"
         Dim objLog As System.IO.StreamWriter = Nothing
@@ -1577,7 +1577,7 @@ Module basServerWatcher
                 '' ログファイルをクローズ
                 objLog.Close()
 
-                meth = eRetCode.ok
+                rtnValue = eRetCode.ok
 
             Catch objEx As MissingMethodException
             Catch objEx As Exception
@@ -1586,12 +1586,12 @@ Module basServerWatcher
 
         ' The list is cleared only after a successful write. On failure the items stay in the
         ' ListBox, so the next call writes them again.
-        If meth = eRetCode.ok Then
+        If rtnValue = eRetCode.ok Then
             If bolClearData Then
                 objLst.Items.Clear()
             End If
         End If
-        Return meth
+        Return rtnValue
 
     End Function
 
@@ -1622,7 +1622,7 @@ Module basServerWatcher
     Public Function DelPath2File(strPath As String, intDay As Integer, ByRef rMsg As String) As eRetCode
         ' Deletes the files in strPath (top level only, any extension) whose last write time is
         ' older than the cutoff. The result line is appended to rMsg, which is never cleared here.
-        Dim meth As eRetCode = eRetCode.failed
+        Dim rtnValue As eRetCode = eRetCode.failed
 
         Dim datDelDate As DateTime
         Dim inti As Integer
@@ -1672,11 +1672,10 @@ Module basServerWatcher
         End Try
 
         ' Reached only after an exception, so the result is failed.
-        Return meth
+        Return rtnValue
 
     End Function
 
-    ''' </summary>
     ''' <param name="strFile">情報受け渡しファイル</param>
     ''' <param name="rInf"> 取得した情報</param>
     ''' <param name="rMsg">エラーメッセージ</param>
