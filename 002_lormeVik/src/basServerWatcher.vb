@@ -112,7 +112,7 @@ Module basServerWatcher
         Public VMHost As String
         Public bolRemote As Boolean
         Public strPasswordRDP As String
-        Public bolPasswordDiaplay As Boolean
+        Public bolPasswordDisplay As Boolean
         Public intRDPW As Integer
         Public intRDPH As Integer
         Public strRemoteConnectID As String
@@ -808,7 +808,7 @@ Module basServerWatcher
                                     Case "RDP_PASS" & mKEY_KUGI
                                         infSv.strPasswordRDP = strVal
                                     Case "RDP_PASS_DISPLAY" & mKEY_KUGI
-                                        infSv.bolPasswordDiaplay = bolCheck
+                                        infSv.bolPasswordDisplay = bolCheck
                                     Case "RDP_WIDTH" & mKEY_KUGI
                                         infSv.intRDPW = CInt(pIn2Number(strVal))
                                     Case "RDP_HEIGHT" & mKEY_KUGI
@@ -1083,7 +1083,7 @@ Module basServerWatcher
                 objFile.Write("VM_HOST" & mKEY_KUGI & infSv.VMHost & vbCrLf)
                 objFile.Write("REMOTE_CHECKED" & mKEY_KUGI & infSv.bolRemote.ToString & vbCrLf)
                 objFile.Write("RDP_PASS" & mKEY_KUGI & infSv.strPasswordRDP & vbCrLf)
-                objFile.Write("RDP_PASS_DISPLAY" & mKEY_KUGI & infSv.bolPasswordDiaplay.ToString & vbCrLf)
+                objFile.Write("RDP_PASS_DISPLAY" & mKEY_KUGI & infSv.bolPasswordDisplay.ToString & vbCrLf)
                 objFile.Write("RDP_WIDTH" & mKEY_KUGI & infSv.intRDPW.ToString & vbCrLf)
                 objFile.Write("RDP_HEIGHT" & mKEY_KUGI & infSv.intRDPH.ToString & vbCrLf)
                 objFile.Write("REMOTE_CONNECTID" & mKEY_KUGI & infSv.strRemoteConnectID & vbCrLf)

@@ -218,7 +218,7 @@ Partial Public Class frmInfoServer
 
                 chkRemote.Checked = objServer.bolRemote
                 txtPasswordRDP.Text = objServer.strPasswordRDP
-                chkPassDisplay.Checked = objServer.bolPasswordDiaplay
+                chkPassDisplay.Checked = objServer.bolPasswordDisplay
 
                 txtRDPW.Text = objServer.intRDPW.ToString
                 txtRDPH.Text = objServer.intRDPH.ToString
@@ -561,7 +561,7 @@ Partial Public Class frmInfoServer
         objServer.strPasswordRDP = txtPasswordRDP.Text.Trim
 
         ' チェックBoxパスワード確認
-        objServer.bolPasswordDiaplay = chkPassDisplay.Checked
+        objServer.bolPasswordDisplay = chkPassDisplay.Checked
 
         ' TextBox幅
         objServer.intRDPW = CInt(pIn2Number(txtRDPW.Text))
