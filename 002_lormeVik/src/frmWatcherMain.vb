@@ -387,7 +387,7 @@ Public Class frmWatcherMain
       Else
 
         ' From here on, mServerid holds the server name (column 0) for the prompt, not the ID.
-        mServerid = pIn2String(Spread(0, Spread.CurrentCell.RowIndex).Value, False, "")
+        mServerid = pIn2String(Spread(mCOL_サーバー名, Spread.CurrentCell.RowIndex).Value, False, "")
 
         mMsg = mServerid & "のサーバー情報を削除します."
         mMsg = mMsg & vbNewLine & "設定ファイルは、所定のフォルダにバックアップします."
@@ -669,7 +669,7 @@ Public Class frmWatcherMain
         If InStr(Spread.CurrentCell.Value, "ROW_") = 1 Then
           objStatusLabel.Text = ""
         Else
-          objStatusLabel.Text = Spread(0, Spread.CurrentCell.RowIndex).Value.ToString & ":" & _
+          objStatusLabel.Text = Spread(mCOL_サーバー名, Spread.CurrentCell.RowIndex).Value.ToString & ":" & _
                                 Spread(mCOL_SERVERID, Spread.CurrentCell.RowIndex).Value.ToString _
                                 & Space(10) & _
                                 Spread(Spread.CurrentCell.ColumnIndex, Spread.CurrentCell.RowIndex).Value.ToString
@@ -1801,10 +1801,10 @@ Public Class frmWatcherMain
                 mServerID = pIn2String(Spread(mCOL_SERVERID, i).Value, False, "")
                 If mServerID.ToLower = mBufs(0) Then
                   'キー一致した場合.
-                  Call SpreadSetCell(4, i, mBufs(1), Color.White, Color.Red, True)
+                  Call SpreadSetCell(mCOL_稼働状態, i, mBufs(1), Color.White, Color.Red, True)
                   ' The date fields are restored only when they parse as dates.
-                  Spread(5, i).Value = mBufs(2)
-                  If IsDate(mBufs(3)) Then Spread(6, i).Value = mBufs(3)
+                  Spread(mCOL_NG回数, i).Value = mBufs(2)
+                  If IsDate(mBufs(3)) Then Spread(mCOL_NG初回時間, i).Value = mBufs(3)
                   If IsDate(mBufs(4)) Then Spread(mCOL_SENDMAIL, i).Value = mBufs(4)
                   Exit For
                 End If
@@ -1838,13 +1838,13 @@ Public Class frmWatcherMain
       Try
         For i = 0 To Spread.Rows.Count - 1
           ' Rows with an NG count of 0 or blank are not saved.
-          If pIn2Number(Spread(5, i).Value) = 0 Then
+          If pIn2Number(Spread(mCOL_NG回数, i).Value) = 0 Then
             Continue For
           End If
           mBuf = pIn2String(Spread(mCOL_SERVERID, i).Value, False, "")
-          mBuf = mBuf & vbTab & pIn2String(Spread(4, i).Value, False, "")
-          mBuf = mBuf & vbTab & pIn2String(Spread(5, i).Value, False, "")
-          mBuf = mBuf & vbTab & pIn2String(Spread(6, i).Value, False, "")
+          mBuf = mBuf & vbTab & pIn2String(Spread(mCOL_稼働状態, i).Value, False, "")
+          mBuf = mBuf & vbTab & pIn2String(Spread(mCOL_NG回数, i).Value, False, "")
+          mBuf = mBuf & vbTab & pIn2String(Spread(mCOL_NG初回時間, i).Value, False, "")
           mBuf = mBuf & vbTab & pIn2String(Spread(mCOL_SENDMAIL, i).Value, False, "")
           If mBuf.Length = 0 Then
             Continue For
@@ -2181,44 +2181,44 @@ Public Class frmWatcherMain
           ' "ROW_".
           Spread.Rows.Add("ROW_" & mInf.ServerId.ToString)
           mRowIdx = Spread.RowCount - 1
-          Spread(0, mRowIdx).Value = mInf.ServerName.ToString
+          Spread(mCOL_サーバー名, mRowIdx).Value = mInf.ServerName.ToString
           Spread(mCOL_SERVERID, mRowIdx).Value = mInf.ServerId.ToString
           '監視停止グレー色設定.
           If mInf.StopWatch.Checked Then
-            Call SpreadSetCell(4, mRowIdx, pMSG_監視停止, Color.Blue, Color.DarkGray, True)
+            Call SpreadSetCell(mCOL_稼働状態, mRowIdx, pMSG_監視停止, Color.Blue, Color.DarkGray, True)
           End If
 
         ElseIf mboServerChange Then
           ' Only the status cell is reset on a change. NG count, first NG time and mail time are
           ' kept.
           If mInf.StopWatch.Checked Then
-            Call SpreadSetCell(4, mRowIdx, pMSG_監視停止, Color.Blue, Color.DarkGray, True)
+            Call SpreadSetCell(mCOL_稼働状態, mRowIdx, pMSG_監視停止, Color.Blue, Color.DarkGray, True)
           Else
-            Call SpreadSetCell(4, mRowIdx, "", Color.Black, Color.White, True)
+            Call SpreadSetCell(mCOL_稼働状態, mRowIdx, "", Color.Black, Color.White, True)
           End If
 
         End If
 
         '新規追加または, サーバー情報が変更してある場合.
         If mBoSpreadNew Or mboServerChange Then
-          Spread(0, mRowIdx).Value = pIn2String(mInf.ServerName, False, "")
-          Spread(1, mRowIdx).Value = pIn2String(mInf.Yakuwari, False, "")
-          Spread(2, mRowIdx).Value = pIn2String(mInf.SystemName, False, "")
+          Spread(mCOL_サーバー名, mRowIdx).Value = pIn2String(mInf.ServerName, False, "")
+          Spread(mCOL_役割, mRowIdx).Value = pIn2String(mInf.Yakuwari, False, "")
+          Spread(mCOL_システム名, mRowIdx).Value = pIn2String(mInf.SystemName, False, "")
           ' When HTTP is checked and a URL is set, the address column shows the URL instead of the
           ' IP.
           If mInf.Http.Checked Then
             If IsNull(mInf.Http.http, True) Then
-              Spread(3, mRowIdx).Value = pIn2String(mInf.IpAddr, False, "")
+              Spread(mCOL_アドレス, mRowIdx).Value = pIn2String(mInf.IpAddr, False, "")
             Else
-              Spread(3, mRowIdx).Value = pIn2String(mInf.Http.http, False, "")
+              Spread(mCOL_アドレス, mRowIdx).Value = pIn2String(mInf.Http.http, False, "")
             End If
           Else
-            Spread(3, mRowIdx).Value = pIn2String(mInf.IpAddr, False, "")
+            Spread(mCOL_アドレス, mRowIdx).Value = pIn2String(mInf.IpAddr, False, "")
           End If
 
-          Spread(7, mRowIdx).Value = GetChecked2Mark(mInf.FileShare.Checked)
-          Spread(8, mRowIdx).Value = GetChecked2Mark(mInf.Ftp.Checked)
-          Spread(9, mRowIdx).Value = GetChecked2Mark(mInf.Http.Checked)
+          Spread(mCOL_FILESHARE, mRowIdx).Value = GetChecked2Mark(mInf.FileShare.Checked)
+          Spread(mCOL_FTP, mRowIdx).Value = GetChecked2Mark(mInf.Ftp.Checked)
+          Spread(mCOL_HTTP, mRowIdx).Value = GetChecked2Mark(mInf.Http.Checked)
           Spread(mCOL_PING, mRowIdx).Value = GetChecked2Mark(mInf.Ping.Checked)
           Spread(mCOL_POP3, mRowIdx).Value = GetChecked2Mark(mInf.Pop3.Checked)
           Spread(mCOL_SMTP, mRowIdx).Value = GetChecked2Mark(mInf.SMTP.Checked)
@@ -2253,9 +2253,9 @@ Public Class frmWatcherMain
       Next
 
       '表示するかどうか
-      Spread.Columns(7).Visible = mInfSp.FileShare.Checked
-      Spread.Columns(8).Visible = mInfSp.Ftp.Checked
-      Spread.Columns(9).Visible = mInfSp.Http.Checked
+      Spread.Columns(mCOL_FILESHARE).Visible = mInfSp.FileShare.Checked
+      Spread.Columns(mCOL_FTP).Visible = mInfSp.Ftp.Checked
+      Spread.Columns(mCOL_HTTP).Visible = mInfSp.Http.Checked
       Spread.Columns(mCOL_PING).Visible = mInfSp.Ping.Checked
       Spread.Columns(mCOL_POP3).Visible = mInfSp.Pop3.Checked
       Spread.Columns(mCOL_SMTP).Visible = mInfSp.SMTP.Checked
@@ -2266,12 +2266,12 @@ Public Class frmWatcherMain
       Spread.Columns(mCOL_EVENTLOG).Visible = mInfSp.EventLog.Checked
 
 
-      Spread.Columns(0).AutoSizeMode = DataGridViewAutoSizeColumnMode.AllCells '幅を最長にする
-      Spread.Columns(1).AutoSizeMode = DataGridViewAutoSizeColumnMode.AllCells '幅を最長にする
+      Spread.Columns(mCOL_サーバー名).AutoSizeMode = DataGridViewAutoSizeColumnMode.AllCells '幅を最長にする
+      Spread.Columns(mCOL_役割).AutoSizeMode = DataGridViewAutoSizeColumnMode.AllCells '幅を最長にする
 
       ' Rows are sorted after all updates. The row numbers taken from the snapshot are used only
       ' before this point.
-      Spread.Sort(Spread.Columns(0), System.ComponentModel.ListSortDirection.Ascending)
+      Spread.Sort(Spread.Columns(mCOL_サーバー名), System.ComponentModel.ListSortDirection.Ascending)
 
 
     Catch ex As Exception
@@ -2321,40 +2321,40 @@ Public Class frmWatcherMain
         rInf(mCnt).ServerId = mWork
 
         '----------サーバー名----------
-        mWork = pIn2String(Spread(0, i).Value, False, "")
+        mWork = pIn2String(Spread(mCOL_サーバー名, i).Value, False, "")
         rInf(mCnt).ServerName = LCase(mWork)
 
         '----------状態(監視中・停止中)----------
-        mWork = pIn2String(Spread(4, i).Value, False, "")
+        mWork = pIn2String(Spread(mCOL_稼働状態, i).Value, False, "")
         rInf(mCnt).Status = LCase(mWork)
 
         '----------役割----------
-        mWork = pIn2String(Spread(1, i).Value, False, "")
+        mWork = pIn2String(Spread(mCOL_役割, i).Value, False, "")
         rInf(mCnt).Part = LCase(mWork)
 
         '----------システム名----------
-        mWork = pIn2String(Spread(2, i).Value, False, "")
+        mWork = pIn2String(Spread(mCOL_システム名, i).Value, False, "")
         rInf(mCnt).SystemName = LCase(mWork)
 
         '----------IPアドレス----------
-        mWork = pIn2String(Spread(3, i).Value, False, "")
+        mWork = pIn2String(Spread(mCOL_アドレス, i).Value, False, "")
         rInf(mCnt).Addr = LCase(mWork)
 
 
         '----------以下は確認項目----------
-        mWork = pIn2String(Spread(7, i).Value, False, "")
+        mWork = pIn2String(Spread(mCOL_FILESHARE, i).Value, False, "")
         ' A check counts as on when its cell is not blank. Both "-" and the ○/× result marks
         ' count. A result that is neither ok nor ng blanks the cell, so it reads here as off.
         If Not IsNull(mWork, True) Then
           rInf(mCnt).Share = True
         End If
 
-        mWork = pIn2String(Spread(8, i).Value, False, "")
+        mWork = pIn2String(Spread(mCOL_FTP, i).Value, False, "")
         If Not IsNull(mWork, True) Then
           rInf(mCnt).Ftp = True
         End If
 
-        mWork = pIn2String(Spread(9, i).Value, False, "")
+        mWork = pIn2String(Spread(mCOL_HTTP, i).Value, False, "")
         If Not IsNull(mWork, True) Then
           rInf(mCnt).Http = True
         End If
@@ -2434,8 +2434,7 @@ Public Class frmWatcherMain
     Spread.Columns.Clear() '再初期化時に列が重複しないように
 
 
-    ' Columns are added in the order of the mCOL_ constants. Code elsewhere also uses the literal
-    ' indices 4 to 9 and 20.
+    ' Columns are added in the order of the mCOL_ constants.
     Spread.Columns.Add("COL_" & mCOL_サーバー名.ToString, "サーバー名")
     Spread.Columns.Add("COL_" & mCOL_役割.ToString, "役 割")
     Spread.Columns.Add("COL_" & mCOL_システム名.ToString, "システム名")
@@ -2717,24 +2716,24 @@ Public Class frmWatcherMain
                   mbolExcluded = True
                 Else
                   strMsg = ""
-                  Spread(20, mRowIdx).Value = mInf.statDate '取得日時
+                  Spread(mCOL_取得日時, mRowIdx).Value = mInf.statDate '取得日時
                 End If
 
                 ' The status cell is first set to 対象外 and then replaced by 異常 or 正常 below. An
                 ' excluded row (bolStart False) with no ng result keeps 対象外, and its counters are
                 ' left untouched.
-                Call SpreadSetCell(4, mRowIdx, "対象外", Color.Blue, Color.White, True)
+                Call SpreadSetCell(mCOL_稼働状態, mRowIdx, "対象外", Color.Blue, Color.White, True)
 
                 '----------File Share----------
-                mbolStatNg = SpreadSetStatMoji(7, mRowIdx, mInf.statFileShare, "FileShare", mCheck)
+                mbolStatNg = SpreadSetStatMoji(mCOL_FILESHARE, mRowIdx, mInf.statFileShare, "FileShare", mCheck)
                 If mbolStatNg Then mBoNg = True
 
                 '----------FTP----------
-                mbolStatNg = SpreadSetStatMoji(8, mRowIdx, mInf.statFtp, "FTP", mCheck)
+                mbolStatNg = SpreadSetStatMoji(mCOL_FTP, mRowIdx, mInf.statFtp, "FTP", mCheck)
                 If mbolStatNg Then mBoNg = True
 
                 '----------Http----------
-                mbolStatNg = SpreadSetStatMoji(9, mRowIdx, mInf.statHttp, "HTTP", mCheck)
+                mbolStatNg = SpreadSetStatMoji(mCOL_HTTP, mRowIdx, mInf.statHttp, "HTTP", mCheck)
                 If mbolStatNg Then mBoNg = True
 
                 '----------PING----------
@@ -2772,24 +2771,24 @@ Public Class frmWatcherMain
 
                 ' Column 5 holds the consecutive NG count carried over from earlier passes and
                 ' from errStat.log. A blank cell counts as 0.
-                mNgNum = CInt(pcNumeric(Spread(5, mRowIdx).Value))
+                mNgNum = CInt(pcNumeric(Spread(mCOL_NG回数, mRowIdx).Value))
 
                 If mBoNg Then
 
-                  Call SpreadSetCell(4, mRowIdx, "異常", Color.White, Color.Red, True)
+                  Call SpreadSetCell(mCOL_稼働状態, mRowIdx, "異常", Color.White, Color.Red, True)
 
                   mNgNum = mNgNum + 1
 
                   '----------カウント----------
                   If mNgNum = 1 Then
-                    Call SpreadSetCell(5, mRowIdx, mNgNum.ToString, Color.Black, Color.White, True)
-                    Call SpreadSetCell(6, mRowIdx, mInf.statDate, Color.Black, Color.White, True)
+                    Call SpreadSetCell(mCOL_NG回数, mRowIdx, mNgNum.ToString, Color.Black, Color.White, True)
+                    Call SpreadSetCell(mCOL_NG初回時間, mRowIdx, mInf.statDate, Color.Black, Color.White, True)
                     mRowNgDate = mInf.statDate
                   Else
-                    Call SpreadSetCell(5, mRowIdx, mNgNum.ToString, Color.Black, Color.White, True)
+                    Call SpreadSetCell(mCOL_NG回数, mRowIdx, mNgNum.ToString, Color.Black, Color.White, True)
 
                     'NG初発生時間
-                    mRowNgDate = pIn2String(Spread(6, mRowIdx).Value, False, "")
+                    mRowNgDate = pIn2String(Spread(mCOL_NG初回時間, mRowIdx).Value, False, "")
 
                   End If
                   Call pAddListBoxItem(mCheck & " <" & mNgNum.ToString & ">", LstErr, True, False, False, False, True, False, True)
@@ -2854,15 +2853,15 @@ Public Class frmWatcherMain
                   mCntErr = mCntErr + 1
                 ElseIf mbolExcluded = False Then
                   '----------正常で入ってきた場合----------
-                  mstrTmp1 = pIn2String(Spread(5, mRowIdx).Value, False, "")
-                  mRowNgDate = pIn2String(Spread(6, mRowIdx).Value, False, "")
+                  mstrTmp1 = pIn2String(Spread(mCOL_NG回数, mRowIdx).Value, False, "")
+                  mRowNgDate = pIn2String(Spread(mCOL_NG初回時間, mRowIdx).Value, False, "")
                   mstrTmp3 = pIn2String(Spread(mCOL_SENDMAIL, mRowIdx).Value, False, "")
 
                   '前回NGメール送信実績がない場合.
                   If mstrTmp3 = "" Then
 
-                    Call SpreadSetCell(5, mRowIdx, "", Color.Black, Color.White, True)
-                    Call SpreadSetCell(6, mRowIdx, "", Color.Black, Color.White, True)
+                    Call SpreadSetCell(mCOL_NG回数, mRowIdx, "", Color.Black, Color.White, True)
+                    Call SpreadSetCell(mCOL_NG初回時間, mRowIdx, "", Color.Black, Color.White, True)
                     Call SpreadSetCell(mCOL_SENDMAIL, mRowIdx, "", Color.Black, Color.White, True)
 
                   Else
@@ -2889,7 +2888,7 @@ Public Class frmWatcherMain
                     End If
 
                   End If
-                  Call SpreadSetCell(4, mRowIdx, "正常", Color.White, Color.Blue, True)
+                  Call SpreadSetCell(mCOL_稼働状態, mRowIdx, "正常", Color.White, Color.Blue, True)
                 End If
 
                 Exit For
@@ -2977,8 +2976,8 @@ Public Class frmWatcherMain
         ' Recovered rows lose their NG count, first NG time and mail time only here. While
         ' recovery mail is turned off, mCntOkMail is -1 and those cells stay as they were.
         For i = 0 To mCntOkMail
-          SpreadSetCell(5, strOkRowIdx(i), "", Color.Black, Color.White, True)
-          SpreadSetCell(6, strOkRowIdx(i), "", Color.Black, Color.White, True)
+          SpreadSetCell(mCOL_NG回数, strOkRowIdx(i), "", Color.Black, Color.White, True)
+          SpreadSetCell(mCOL_NG初回時間, strOkRowIdx(i), "", Color.Black, Color.White, True)
           SpreadSetCell(mCOL_SENDMAIL, strOkRowIdx(i), "", Color.Black, Color.White, True)
         Next
 
