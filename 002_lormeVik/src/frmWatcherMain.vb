@@ -2629,7 +2629,7 @@ Public Class frmWatcherMain
     Dim mSendTitle As String = ""
     Dim mSendBody As String = ""
     Dim strOkNgRowDate2 As String = ""
-    Dim mbolNgSeizoku As Boolean = True
+    Dim mbolNgKeizoku As Boolean = True
     Dim mTimeNow As DateTime = Now
     Dim mbolExcluded As Boolean = False
 
@@ -2800,12 +2800,12 @@ Public Class frmWatcherMain
                     mNowSend = pIn2String(Spread(mCOL_SENDMAIL, mRowIdx).Value, False, "")
 
                     ' No earlier mail time is recorded for this row, so this is the first failure
-                    ' notice. Clearing mbolNgSeizoku makes the subject read 障害発生 rather than 障害継続
+                    ' notice. Clearing mbolNgKeizoku makes the subject read 障害発生 rather than 障害継続
                     ' whenever any row in this pass is a first notice.
                     If mNowSend = "" Then
                       mbolOkMail = True
                       strOkNgRowDate2 = ""
-                      mbolNgSeizoku = False
+                      mbolNgKeizoku = False
                     ElseIf IsDate(mNowSend) Then
                       mMinutes = DateDiff(DateInterval.Minute, CDate(mNowSend), mTimeNow)
                       ' Resends once the last mail is at least 60 - Interval minutes old. With
@@ -2930,7 +2930,7 @@ Public Class frmWatcherMain
       If mCntNgMail > -1 And mCntOkMail = -1 Then
 
         ' The subject says 継続 only when every mailed failure in this pass was a resend.
-        If mbolNgSeizoku Then
+        If mbolNgKeizoku Then
           mSendTitle = "【障害継続通知】  :" & Format(mTimeNow, "MM/dd HH:mm") & "-" & strOkNgServer
         Else
           mSendTitle = "【障害発生通知】  :" & Format(mTimeNow, "MM/dd HH:mm") & "-" & strOkNgServer
