@@ -11,7 +11,7 @@ Module basServerWatcherDB
 		Dim bolFind As Boolean			'フィールドの存在 比較時true
 		Dim bolPKey As Boolean			'プライマリキー
 		Dim bolNotNull As Boolean			'null の使用 false
-		Dim strColumName As String		'列名
+		Dim strColumnName As String		'列名
 		Dim enumType As ADOX.DataTypeEnum	'型
 		Dim intSize As Integer			'サイズ
 	End Structure
@@ -30,23 +30,23 @@ Module basServerWatcherDB
 		Dim objConnect As New ADODB.Connection()
 		Dim objCat As New ADOX.Catalog()
 		Dim objTable As New ADOX.Table()
-		Dim strAppPath As String = pGetAppPath()
-		Dim strAppStoreProcClosedServiceName As String = pAdd_PathFileNet(strAppPath, pFILE_MDB)
+		Dim strAppPath As String = pAppPath()
+		Dim strAppDBPath As String = pAdd_PathFile(strAppPath, pFILE_MDB)
 
 		Dim bolOK As Boolean = False
 		'ＤＢチェック
-		strDBPath = pAdd_PathFileNet(strFolderPath, pFILE_MDB)
+		strDBPath = pAdd_PathFile(strFolderPath, pFILE_MDB)
 		pRetVal = pChk_File(strDBPath)
 		If pRetVal = eRetCode.failed Then
 			'DBがない
-			pRetVal = pChk_File(strAppStoreProcClosedServiceName)
+			pRetVal = pChk_File(strAppDBPath)
 			' If the bundled database is missing as well, bolOK stays false and the database is
 			' not opened.
 			If pRetVal = eRetCode.failed Then
 			Else
 				'フォルダがない場合があるので作る
-				pCreateFolder(strFolderPath)
-				pFileMove(strAppStoreProcClosedServiceName, strDBPath)
+				pCreatePath(strFolderPath)
+				pFileMove(strAppDBPath, strDBPath)
 				' The file is checked again after the move so the database is opened only when it
 				' is really in the data folder.
 				pRetVal = pChk_File(strDBPath)
@@ -122,7 +122,7 @@ Module basServerWatcherDB
 			For Each objColumn In objdefTable.Columns
 				For pt_lngI = 0 To lngMax
 					'フィールドが存在
-					If objColumn.Name = rInf(pt_lngI).strColumName Then
+					If objColumn.Name = rInf(pt_lngI).strColumnName Then
 						rInf(pt_lngI).bolFind = True
 						lngCntColumn += 1
 						' Leaving the inner loop after a match counts each existing column at most
@@ -139,7 +139,7 @@ Module basServerWatcherDB
 						'COLUMNの格納
 						objColumn = New ADOX.Column
 						With objColumn
-							.Name = rInf(pt_lngI).strColumName
+							.Name = rInf(pt_lngI).strColumnName
 							.Type = rInf(pt_lngI).enumType
 							.DefinedSize = rInf(pt_lngI).intSize
 							'NOT　NULL 項目
@@ -176,7 +176,7 @@ Module basServerWatcherDB
 		lngCnt += 1
 		ReDim Preserve rInf(lngCnt)
 		With rInf(lngCnt)
-			.strColumName = "IMPORT_SNMP_FLG"
+			.strColumnName = "IMPORT_SNMP_FLG"
 			.enumType = ADOX.DataTypeEnum.adInteger
 		End With
 	End Sub
@@ -213,7 +213,7 @@ Module basServerWatcherDB
 			For Each objColumn In objdefTable.Columns
 				For pt_lngI = 0 To lngMax
 					'フィールドが存在
-					If objColumn.Name = rInf(pt_lngI).strColumName Then
+					If objColumn.Name = rInf(pt_lngI).strColumnName Then
 						rInf(pt_lngI).bolFind = True
 						lngCntColumn += 1
 						Exit For
@@ -228,7 +228,7 @@ Module basServerWatcherDB
 						'COLUMNの格納
 						objColumn = New ADOX.Column
 						With objColumn
-							.Name = rInf(pt_lngI).strColumName
+							.Name = rInf(pt_lngI).strColumnName
 							.Type = rInf(pt_lngI).enumType
 							.DefinedSize = rInf(pt_lngI).intSize
 							'NOT　NULL 項目
@@ -263,7 +263,7 @@ Module basServerWatcherDB
 		lngCnt += 1
 		ReDim Preserve rInf(lngCnt)
 		With rInf(lngCnt)
-			.strColumName = "IMPORT_SNMP_FLG"
+			.strColumnName = "IMPORT_SNMP_FLG"
 			.enumType = ADOX.DataTypeEnum.adInteger
 		End With
 	End Sub
@@ -300,7 +300,7 @@ Module basServerWatcherDB
 			For Each objColumn In objdefTable.Columns
 				For pt_lngI = 0 To lngMax
 					'フィールドが存在
-					If objColumn.Name = rInf(pt_lngI).strColumName Then
+					If objColumn.Name = rInf(pt_lngI).strColumnName Then
 						rInf(pt_lngI).bolFind = True
 						lngCntColumn += 1
 						Exit For
@@ -315,7 +315,7 @@ Module basServerWatcherDB
 						'COLUMNの格納
 						objColumn = New ADOX.Column
 						With objColumn
-							.Name = rInf(pt_lngI).strColumName
+							.Name = rInf(pt_lngI).strColumnName
 							.Type = rInf(pt_lngI).enumType
 							.DefinedSize = rInf(pt_lngI).intSize
 							'NOT　NULL 項目
@@ -350,7 +350,7 @@ Module basServerWatcherDB
 		lngCnt += 1
 		ReDim Preserve rInf(lngCnt)
 		With rInf(lngCnt)
-			.strColumName = "IMPORT_SNMP_FLG"
+			.strColumnName = "IMPORT_SNMP_FLG"
 			.enumType = ADOX.DataTypeEnum.adInteger
 		End With
 	End Sub
