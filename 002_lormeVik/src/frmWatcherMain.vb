@@ -1920,7 +1920,7 @@ Public Class frmWatcherMain
     Dim mfile2Save() As String = Directory.GetFiles(mFilePath, pFILE_KEY_TYPEPERF & "*.txt")
     Dim i As Integer = 0
     Dim j As Integer = 0
-    Dim mCnumeric As New clsTypePerf
+    Dim mCTypePerf As New clsTypePerf
 
     '作業変数
     Dim mUserInf As clsWatcher.pUserPass
@@ -1951,7 +1951,7 @@ Public Class frmWatcherMain
         mCommand = New OleDb.OleDbCommand
         mCommand.Connection = mCN
         For i = 0 To mfile2Save.Length - 1
-          mbolOk = mCnumeric.pAnalyzeTypePerfLogCPU(mfile2Save(i), mUserInf)
+          mbolOk = mCTypePerf.pAnalyzeTypePerfLogCPU(mfile2Save(i), mUserInf)
 
           '解析できなければ、処理をスキップする.
           If mbolOk = False Then
