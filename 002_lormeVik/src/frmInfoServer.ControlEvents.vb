@@ -369,7 +369,7 @@ exit_cmdPostgre_Click:
 		
 	End Sub
 	
-	Private Sub TxtServerName_GotFocus (sender As Object, e As EventArgs) Handles TxtDisplayName.GotFocus
+	Private Sub TxtDisplayName_GotFocus (sender As Object, e As EventArgs) Handles TxtDisplayName.GotFocus
 		' No hint is written while mbolEvents is True.
 		If mbolEvents = True Then Exit Sub
 		objStatusLabel.Text = "サーバー名を設定してください."
@@ -625,7 +625,7 @@ exit_cmdCPU:
 		
 	End Sub
 	
-	Private Sub ChkCPU_CheckedChanged (sender As Object, e As EventArgs) Handles ChkSNMP.CheckedChanged
+	Private Sub ChkSNMP_CheckedChanged (sender As Object, e As EventArgs) Handles ChkSNMP.CheckedChanged
 		If mGetData2Run = False Then
 			Checked2EnabledControl()
 		End If

@@ -9,7 +9,7 @@ Partial Public Class frmInfoServer
 #Region "フォームの定義"
 #End Region
 #Region "Forms Events"
-    Private Sub frmServerInfo_Activated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Activated, Me.Shown
+    Private Sub frmInfoServer_Activated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Activated, Me.Shown
 
         ' Activated fires every time the form regains focus (Mono raises only Shown); this flag
         ' limits the setup to the first of them after Load, which resets it.
@@ -34,11 +34,11 @@ Partial Public Class frmInfoServer
 
     End Sub
 
-    Private Sub frmServerInfo_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub frmInfoServer_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
     End Sub
 
-    Private Sub frmServerInfo_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub frmInfoServer_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         ' KeyCode carries no modifier bits, so Shift+Enter still matches Keys.Return here.
         Dim KeyAscii As Short = e.KeyCode
         Select Case KeyAscii
@@ -52,7 +52,7 @@ Partial Public Class frmInfoServer
         End Select
     End Sub
 
-    Private Sub frmServerInfo_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmInfoServer_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' The event log check is hidden on this form, along with its credentials, test button and
         ' pause box.
         Me.ChkEventLog.Visible = False
