@@ -117,7 +117,7 @@ Partial Class frmInfoServer
         Me.Label16 = New System.Windows.Forms.Label()
         Me.CmdOutOf = New System.Windows.Forms.Button()
         Me.PanBase = New System.Windows.Forms.Panel()
-        Me.CmdConnNetFhare = New System.Windows.Forms.Button()
+        Me.CmdConnNetShare = New System.Windows.Forms.Button()
         Me.TxtPostgrePort = New System.Windows.Forms.TextBox()
         Me.CmdConnPostgre = New System.Windows.Forms.Button()
         Me.TxtPostgreUser = New System.Windows.Forms.TextBox()
@@ -1344,7 +1344,7 @@ Partial Class frmInfoServer
         '
         Me.PanBase.Controls.Add(Me.lblOK_SNMP)
         Me.PanBase.Controls.Add(Me.Label35)
-        Me.PanBase.Controls.Add(Me.CmdConnNetFhare)
+        Me.PanBase.Controls.Add(Me.CmdConnNetShare)
         Me.PanBase.Controls.Add(Me.TxtPostgrePort)
         Me.PanBase.Controls.Add(Me.CmdConnPostgre)
         Me.PanBase.Controls.Add(Me.TxtPostgreUser)
@@ -1436,17 +1436,17 @@ Partial Class frmInfoServer
         Me.PanBase.Size = New System.Drawing.Size(546, 466)
         Me.PanBase.TabIndex = 113
         '
-        'CmdConnNetFhare
+        'CmdConnNetShare
         '
-        Me.CmdConnNetFhare.BackColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer))
-        Me.CmdConnNetFhare.Location = New System.Drawing.Point(498, 181)
-        Me.CmdConnNetFhare.Name = "CmdConnNetFhare"
-        Me.CmdConnNetFhare.Size = New System.Drawing.Size(42, 21)
-        Me.CmdConnNetFhare.TabIndex = 418
-        Me.CmdConnNetFhare.TabStop = False
-        Me.CmdConnNetFhare.Text = "テスト"
-        Me.objToolTip.SetToolTip(Me.CmdConnNetFhare, "FTPの接続テスト")
-        Me.CmdConnNetFhare.UseVisualStyleBackColor = False
+        Me.CmdConnNetShare.BackColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer))
+        Me.CmdConnNetShare.Location = New System.Drawing.Point(498, 181)
+        Me.CmdConnNetShare.Name = "CmdConnNetShare"
+        Me.CmdConnNetShare.Size = New System.Drawing.Size(42, 21)
+        Me.CmdConnNetShare.TabIndex = 418
+        Me.CmdConnNetShare.TabStop = False
+        Me.CmdConnNetShare.Text = "テスト"
+        Me.objToolTip.SetToolTip(Me.CmdConnNetShare, "FTPの接続テスト")
+        Me.CmdConnNetShare.UseVisualStyleBackColor = False
         '
         'TxtPostgrePort
         '

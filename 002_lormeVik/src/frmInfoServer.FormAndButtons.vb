@@ -233,7 +233,7 @@ CmdConnFTPExit:
     End Sub
 
 #Region "接続テストボタン"
-    Private Sub CmdConnNetFhare_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdConnNetFhare.Click
+    Private Sub CmdConnNetShare_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdConnNetShare.Click
         If mbolEvents = True Then
             Exit Sub
         End If

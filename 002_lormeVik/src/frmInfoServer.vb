@@ -24,7 +24,7 @@ Partial Public Class frmInfoServer
     Friend WithEvents chkPostgre As CheckBox
     Friend WithEvents ChkOutOfPostgre As CheckBox
     Friend WithEvents ChkOutOfDisk As CheckBox
-    Friend WithEvents CmdConnNetFhare As Button
+    Friend WithEvents CmdConnNetShare As Button
     Friend WithEvents Label35 As Label
     Friend WithEvents lblOK_SNMP As Label
 

@@ -283,7 +283,7 @@ Public Class EditorTests
 		f.TxtMySQLUser.Text = "watch" : f.TxtMySQLPass.Text = "watchpw" : f.TxtMySQLConnectDB.Text = "watchdb"
 		f.TxtPostgreUser.Text = "watch" : f.TxtPostgrePass.Text = "watchpw" : f.TxtPostgreConnectDB.Text = "watchdb"
 		f.TxtSQLServerUser.Text = "sa" : f.TxtSQLServerPass.Text = "pw" : f.TxtSQLServerConnectDB.Text = "master"
-		Dim btns = {f.CmdConnNetFhare, f.CmdConnFTP, f.CmdHTTP, f.CmdConnPOP, f.CmdConnSMTP, f.CmdConnOra, f.CmdConnMySQL, f.CmdConnPostgre}
+		Dim btns = {f.CmdConnNetShare, f.CmdConnFTP, f.CmdHTTP, f.CmdConnPOP, f.CmdConnSMTP, f.CmdConnOra, f.CmdConnMySQL, f.CmdConnPostgre}
 		For Each b In btns
 			Assert.Contains("正常", Box(b))
 		Next
