@@ -614,7 +614,6 @@ Partial Public Class frmInfoServer
     ''' SendData echoes outgoing text with "C: ".
     ''' </summary>
     Private Shared Function ReceiveData(ByVal stream As Net.Sockets.NetworkStream, ByVal multiLines As Boolean, ByVal bufferSize As Integer, ByVal enc As System.Text.Encoding) As String
-        ' The array holds exactly bufferSize bytes, and each Read fills at most that many.
         Dim data(bufferSize - 1) As Byte
         Dim recbyte As Integer
         Dim msg As String = ""

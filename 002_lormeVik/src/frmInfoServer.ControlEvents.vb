@@ -18,8 +18,6 @@ Partial Public Class frmInfoServer
 	Inherits System.Windows.Forms.Form
 	
 	Private Sub CmdConnMySQL_Click (sender As Object, e As EventArgs) Handles CmdConnMySQL.Click
-		' Declared As Object, so with Option Strict Off the property sets below are late-bound; a
-		' misspelled property name compiles and fails only at run time.
 		Dim objMySQL As Object = New MySqlConnectionStringBuilder   'MyQSL接続文字列
 		Dim strConnSTR As String = Nothing   'データベース接続文字列
 		Dim strMessage As String = ""   'メッセージ文字列
@@ -249,8 +247,7 @@ exit_cmdPostgre_Click:
 			ChkOracle.BackColor = System.Drawing.Color.LightGreen
 			
 			' The default 1521 is filled in only when the port text does not give a positive
-			' number, so a port the user typed is kept. Exit Sub ends this branch early, so code
-			' added below the End If would be skipped whenever a port is already set.
+			' number, so a port the user typed is kept.
 			If basComm.pIn2Number(TxtOraclePort.Text) > 0 Then Exit Sub
 			TxtOraclePort.Text = CStr(1521)
 		End If
@@ -609,8 +606,7 @@ exit_cmdCPU:
 		Dim strWork As String = ""
 		
 		If (e.Data.GetDataPresent(DataFormats.FileDrop)) Then
-			' GetData returns Object; under Option Strict Off it is converted to String() at run
-			' time. Only the first dropped path is used and the rest are ignored.
+			' Only the first dropped path is used and the rest are ignored.
 			Dim strFilePath As String() = e.Data.GetData(DataFormats.FileDrop)
 			If strFilePath.Length > 0 Then TxtShare.Text = strFilePath(0)
 		End If

@@ -1,8 +1,6 @@
 Partial Public Class frmInfoServer
     Inherits System.Windows.Forms.Form
 
-    'Requerido por el Diseñador de Windows Forms
-
     Public pServerid As String = ""
     Dim mActiveForm As Boolean = False
     Dim mGetData2Run As Boolean = False
@@ -18,12 +16,10 @@ Partial Public Class frmInfoServer
         InitializeComponent()
     End Sub
 
-    'Limpiar los recursos que se estén usando.
+    'フォームがコンポーネントの一覧をクリーンアップするために dispose をオーバーライドします。
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
-        ' Finally makes the base form dispose even if disposing the components throws.
         Try
-            ' Components are released only on an explicit Dispose, never from the finalizer.
             If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()
             End If

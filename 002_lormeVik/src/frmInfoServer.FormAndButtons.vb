@@ -212,8 +212,7 @@ CmdOutOfExit:
             Call MessageBox.Show(Me, strMessage, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             GoTo CmdConnFTPExit
         End If
-        ' Or evaluates both tests. Focus goes to the user field even when only the password is
-        ' missing.
+        ' Focus goes to the user field even when only the password is missing.
         If basComm.IsNull(Me.TxtFTPUser.Text, True) Or basComm.IsNull(Me.TxtFTPPass.Text, True) Then
             strMessage = "FTP接続関連項目に未設定項目があります."
             Call MessageBox.Show(Me, strMessage, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)

@@ -28,11 +28,6 @@ Partial Public Class frmInfoServer
     Friend WithEvents Label35 As Label
     Friend WithEvents lblOK_SNMP As Label
 
-    ''' <summary>
-    ''' Without an access modifier, a Const declared in a class is Private, so only this class can
-    ''' read this width. Being a Const, its value is fixed when the code is compiled and cannot be
-    ''' changed at run time.
-    ''' </summary>
     Const mWIDTH_MIN As Int32 = 580
 
 End Class

@@ -1,7 +1,7 @@
 Partial Class frmServerInfo
     Inherits System.Windows.Forms.Form
 
-    'Der Komponenten-Designer benötigt diese Prozedur.
+    'Windows フォーム デザイナーで必要です。
     Private components As System.ComponentModel.IContainer
 
     Public pServerid As String = ""

@@ -18,9 +18,6 @@ Partial Public Class frmServerInfo
     Friend WithEvents lblCPUOK As System.Windows.Forms.Label
 
     '起動時にデータ取得するかどうか
-    ''' <summary>
-    ''' A Private Const is fixed at compile time and usable only within this class.
-    ''' </summary>
     Private Const mWIDTH_MIN As Integer = 529
 
 End Class
