@@ -3,7 +3,6 @@ Imports System.Data.OleDb
 Imports lormeVik.basComm
 Imports lormeVik.basFile
 Imports lormeVik.basCommForm
-Imports lormeVik.basDB
 
 Imports System.IO
 Imports System.Net.NetworkInformation

@@ -1,4 +1,3 @@
-Imports ADOX
 Imports Oracle.ManagedDataAccess.Client
 
 Partial Public Class frmInfoServer

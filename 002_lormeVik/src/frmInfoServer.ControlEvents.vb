@@ -12,7 +12,6 @@ Imports Microsoft.Win32
 Imports Npgsql
 Imports MySql.Data
 Imports MySql.Data.MySqlClient
-Imports MailKit.Net.Imap
 
 Partial Public Class frmInfoServer
 	Inherits System.Windows.Forms.Form
