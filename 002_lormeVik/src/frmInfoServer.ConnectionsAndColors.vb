@@ -108,7 +108,7 @@ Partial Public Class frmInfoServer
         Dim objDBDataReader As SqlClient.SqlDataReader = Nothing
         Dim strSQL As String = ""
         Dim strMessage As String = ""
-        Dim blnErr As Boolean = False
+        Dim blnOK As Boolean = False
 
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
         ' This is paired with the closing call at the end, which passes True as the first
@@ -126,18 +126,15 @@ Partial Public Class frmInfoServer
                                                     Me.TxtSQLServerUser.Text, Me.TxtSQLServerPass.Text, CType(basComm.pIn2Number(Me.TxtSQLServerPort.Text), Int32))
         Try
             objDBConnect = New SqlClient.SqlConnection(strConnect)
-            ' In this method blnErr is True while things are going well and False once an error
-            ' has happened. This is the opposite of LogOnOracle and LogOnFTPServer, so the check
-            ' below shows the message when blnErr is False.
-            blnErr = True
+            blnOK = True
         Catch ex As Exception
             strMessage = "SQLServer.接続に失敗しました."
             strMessage = strMessage & vbNewLine & " " & ex.Message
             strMessage = strMessage & vbNewLine & "のエラーがありました."
-            blnErr = False
+            blnOK = False
         End Try
 
-        If blnErr = True Then
+        If blnOK = True Then
             'コマンドの作成
             Try
                 objDBCommand = objDBConnect.CreateCommand
@@ -157,7 +154,7 @@ Partial Public Class frmInfoServer
                 strMessage = "SQLServer.コマンド実行に失敗しました."
                 strMessage = strMessage & vbNewLine & " " & ex.Message
                 strMessage = strMessage & vbNewLine & "のエラーがありました."
-                blnErr = False
+                blnOK = False
             Finally
 
                 ' The reader is non-Nothing only when ExecuteReader succeeded. So if Open or
@@ -173,7 +170,7 @@ Partial Public Class frmInfoServer
             End Try
         End If
 
-        If blnErr = False Then
+        If blnOK = False Then
             MessageBox.Show(Me, strMessage, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End If
         basCommForm.pEnabledCommandBoutton(Me, True, False, True)

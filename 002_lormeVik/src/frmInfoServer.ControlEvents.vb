@@ -468,17 +468,17 @@ exit_cmdPostgre_Click:
 	
 	Private Sub CmdConnEventLog_Click (sender As Object, e As EventArgs) Handles CmdConnEventLog.Click
 		Dim clsEv As New clsEventLog
-		Dim strTargemComputer As String = TxtIpAddr.Text
+		Dim strTargetComputer As String = TxtIpAddr.Text
 		
 		Dim ret As Boolean = False
 		Dim strEventD() As String = Nothing
 		
-		ret = clsEv.pGetEventLog(strTargemComputer, strEventD)
+		ret = clsEv.pGetEventLog(strTargetComputer, strEventD)
 	End Sub
 	
 	Private Sub cmdSNMP_Click (sender As Object, e As EventArgs) Handles cmdSNMP.Click
-		Dim clsTYpeP As New clsTypePerf
-		Dim strTargemComputer As String = TxtIpAddr.Text
+		Dim clsTypeP As New clsTypePerf
+		Dim strTargetComputer As String = TxtIpAddr.Text
 		
 		Dim ret As Boolean = False
 		Dim strEventD() As String = Nothing

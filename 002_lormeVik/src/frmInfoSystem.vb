@@ -255,11 +255,11 @@ Public Class frmInfoSystem
         ChkForm = eRetCode.ok
 
         Dim strMsg As String = ""
-        Dim strFieldFocus As TextBox
+        Dim ctlFieldFocus As TextBox
         Dim blnChkMail As Boolean
 
         ' Default focus target. Each failing branch replaces it with its own field.
-        strFieldFocus = Me.TxtErrNum
+        ctlFieldFocus = Me.TxtErrNum
         ' 障害を送るにチェックがないときは、Chk しない
         blnChkMail = False
         ' Mail fields are required only when failure or recovery mail is on. The daily status and
@@ -268,76 +268,76 @@ Public Class frmInfoSystem
 
         ' The consecutive-failure count matters only when failure mail is on.
         If Me.ChkSendMailErr.Checked And IsNull(Me.TxtErrNum.Text, True) Then
-            strFieldFocus = Me.TxtErrNum
+            ctlFieldFocus = Me.TxtErrNum
             strMsg = "NG連続送信回数が未設定です."
         ElseIf Me.ChkSendMailErr.Checked And Not pIsNumeric(Me.TxtErrNum.Text) Then
-            strFieldFocus = Me.TxtErrNum
+            ctlFieldFocus = Me.TxtErrNum
             strMsg = "NG連続送信回数に数字以外が設定されています."
 
         ElseIf blnChkMail And IsNull(Me.TxtSMTPAddr.Text, True) Then
-            strFieldFocus = Me.TxtSMTPAddr
+            ctlFieldFocus = Me.TxtSMTPAddr
             strMsg = "SMTPメールアドレスが未設定です."
         ElseIf blnChkMail And IsNull(Me.TxtSendMailAddr.Text, True) Then
-            strFieldFocus = Me.TxtSendMailAddr
+            ctlFieldFocus = Me.TxtSendMailAddr
             strMsg = "送信先メールアドレスが未設定です."
         ElseIf blnChkMail And IsNull(Me.TxtFromMailAddr.Text, True) Then
-            strFieldFocus = Me.TxtFromMailAddr
+            ctlFieldFocus = Me.TxtFromMailAddr
             strMsg = "送信元メールアドレスが未設定です."
 
         ElseIf IsNull(Me.TxtThreadNum.Text, True) Then
-            strFieldFocus = Me.TxtThreadNum
+            ctlFieldFocus = Me.TxtThreadNum
             strMsg = "スレッド数が未設定です."
         ElseIf Not pIsNumeric(Me.TxtThreadNum.Text) Then
-            strFieldFocus = Me.TxtThreadNum
+            ctlFieldFocus = Me.TxtThreadNum
             strMsg = "スレッド数に数字以外が設定されています."
         ElseIf pcNumeric(Me.TxtThreadNum.Text) = 0 Then
-            strFieldFocus = Me.TxtThreadNum
+            ctlFieldFocus = Me.TxtThreadNum
             strMsg = "スレッド数に、0 が設定されています."
         ElseIf IsNull(Me.TxtLogFileDays.Text, True) Then
-            strFieldFocus = Me.TxtLogFileDays
+            ctlFieldFocus = Me.TxtLogFileDays
             strMsg = "履歴保持日数が未設定です."
         ElseIf Not pIsNumeric(Me.TxtLogFileDays.Text) Then
-            strFieldFocus = Me.TxtLogFileDays
+            ctlFieldFocus = Me.TxtLogFileDays
             strMsg = "履歴保持日数に数字以外が設定されています."
         ElseIf pcNumeric(Me.TxtLogFileDays.Text) = 0 Then
-            strFieldFocus = Me.TxtLogFileDays
+            ctlFieldFocus = Me.TxtLogFileDays
             strMsg = "履歴保持日数に、0 が設定されています."
         ElseIf IsNull(Me.TxtInterval.Text, True) Then
-            strFieldFocus = Me.TxtInterval
+            ctlFieldFocus = Me.TxtInterval
             strMsg = "調査時間が未設定です."
         ElseIf Not pIsNumeric(Me.TxtInterval.Text) Then
-            strFieldFocus = Me.TxtInterval
+            ctlFieldFocus = Me.TxtInterval
             strMsg = "調査時間に数字以外が設定されています."
         ElseIf pChkNum2FromTo(Me.TxtInterval.Text, 1, 59) = False Then
             ' 分
-            strFieldFocus = Me.TxtInterval
+            ctlFieldFocus = Me.TxtInterval
             strMsg = "調査時間が範囲外です."
         ElseIf IsNull(Me.TxtRecoverInterval.Text, True) Then
-            strFieldFocus = Me.TxtRecoverInterval
+            ctlFieldFocus = Me.TxtRecoverInterval
             strMsg = "回復時間が未設定です."
         ElseIf Not pIsNumeric(Me.TxtRecoverInterval.Text) Then
-            strFieldFocus = Me.TxtRecoverInterval
+            ctlFieldFocus = Me.TxtRecoverInterval
             strMsg = "回復時間に数字以外が設定されています."
         ElseIf pChkNum2FromTo(Me.TxtRecoverInterval.Text, 1, 59) = False Then
             ' 分
-            strFieldFocus = Me.TxtRecoverInterval
+            ctlFieldFocus = Me.TxtRecoverInterval
             strMsg = "回復時間が範囲外です."
         ElseIf IsNull(Me.TxtErrRetryNum.Text, True) Then
-            strFieldFocus = Me.TxtErrRetryNum
+            ctlFieldFocus = Me.TxtErrRetryNum
             strMsg = "リトライ数が未設定です."
         ElseIf Not pIsNumeric(Me.TxtErrRetryNum.Text) Then
-            strFieldFocus = Me.TxtErrRetryNum
+            ctlFieldFocus = Me.TxtErrRetryNum
             strMsg = "リトライ数に数字以外が設定されています."
         ElseIf pChkNum2FromTo(Me.TxtErrRetryNum.Text, 1, 9) = False Then
-            strFieldFocus = Me.TxtErrRetryNum
+            ctlFieldFocus = Me.TxtErrRetryNum
             strMsg = "リトライ数が範囲外です."
         ElseIf pChkNum2FromTo(Me.TxtSendHH.Text, 0, 23) = False Then
-            strFieldFocus = Me.TxtSendHH
+            ctlFieldFocus = Me.TxtSendHH
             strMsg = "メール送信時間が範囲外です."
         End If
         If strMsg <> "" Then
             ' A disabled box cannot take focus, so focus moves only when the field is enabled.
-            If strFieldFocus.Enabled = True Then strFieldFocus.Focus()
+            If ctlFieldFocus.Enabled = True Then ctlFieldFocus.Focus()
             MsgBox(strMsg, vbCritical, "確認")
             ChkForm = eRetCode.failed
         End If
@@ -359,10 +359,10 @@ Public Class frmInfoSystem
         '
         ' 　備考    :
         '-----------------------------------------------------------------------
-        Dim blnRet As eRetCode
+        Dim intRetCode As eRetCode
 
         ' Stays failed unless every control is filled.
-        blnRet = eRetCode.failed
+        intRetCode = eRetCode.failed
 
         ' パラメーター情報を取得する
         Dim infSys As New pinfSys
@@ -374,7 +374,7 @@ Public Class frmInfoSystem
             ' With no stored settings, Cancel is disabled, leaving the save button as the way out
             ' through the buttons.
             Me.CmdCancel.Enabled = False
-            Return blnRet
+            Return intRetCode
         End If
 
         '画面セット
@@ -410,7 +410,7 @@ Public Class frmInfoSystem
             Me.TxtSendHH.Text = infSys.intSendHH.ToString
             Me.TxtResponseTime.Text = pIn2Number(infSys.ResponseTime).ToString
 
-            blnRet = eRetCode.ok
+            intRetCode = eRetCode.ok
         Catch ex As Exception
             strMsg = "システム情報読み込みに失敗しました." & vbNewLine & _
                     ex.Message & vbNewLine & _
@@ -418,7 +418,7 @@ Public Class frmInfoSystem
             MsgBox(strMsg, vbCritical, "確認")
         End Try
 
-        Return blnRet
+        Return intRetCode
 
     End Function
 

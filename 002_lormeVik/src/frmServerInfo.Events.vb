@@ -35,15 +35,15 @@ Partial Public Class frmServerInfo
     End Sub
 
     Private Sub frmServerInfo_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
-        Dim wReverse As Boolean = True
+        Dim wForward As Boolean = True
         Select Case e.KeyCode
             Case Keys.Enter
                 ' The second argument of SelectNextControl means forward, so Enter moves to the
                 ' next control and Shift+Enter moves back.
-                If e.Modifiers = Keys.Shift Then wReverse = False Else wReverse = True
+                If e.Modifiers = Keys.Shift Then wForward = False Else wForward = True
                 ' The flags are tab stops only, include nested containers, and wrap around at the
                 ' ends.
-                SelectNextControl(ActiveControl, wReverse, True, True, True)
+                SelectNextControl(ActiveControl, wForward, True, True, True)
                 ' Marking Enter as handled keeps it from reaching the focused control after focus
                 ' has moved.
                 e.Handled = True
