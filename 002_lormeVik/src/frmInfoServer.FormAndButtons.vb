@@ -40,8 +40,7 @@ Partial Public Class frmInfoServer
 
     Private Sub frmInfoServer_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         ' KeyCode carries no modifier bits, so Shift+Enter still matches Keys.Return here.
-        Dim KeyAscii As Short = e.KeyCode
-        Select Case KeyAscii
+        Select Case e.KeyCode
             Case System.Windows.Forms.Keys.Return
                 ' Enter moves focus like Tab, and Shift+Enter moves backward. Only tab stops are
                 ' visited, nested controls are included, and focus wraps at the ends.
