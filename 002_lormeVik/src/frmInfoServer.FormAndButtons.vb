@@ -455,8 +455,8 @@ CmdConnSmtpExit:
             tc.Connect(hostname, CInt(lPort))
             ns = tc.GetStream()
             strRet = ReceiveData(ns)
-            ' ReceiveData's reply is compared with this fixed marker; any other greeting, even a
-            ' "-ERR" one, goes on to the login exchange.
+            ' ReceiveData's reply is compared with this fixed marker; a "-ERR" greeting has
+            ' already thrown into the Catch below.
             If strRet <> "ERR@ERR@ERR@ERR" Then
                 SendData(ns, "USER " & TxtPOP3User.Text.Trim & vbCrLf)
                 strRet = ReceiveData(ns)
@@ -465,9 +465,8 @@ CmdConnSmtpExit:
                 strRet = ReceiveData(ns)
                 SendData(ns, "STAT" & vbCrLf)
                 strRet = ReceiveData(ns)
-                ' USER and PASS replies are never inspected, so a rejected login only shows up
-                ' here: a "-ERR" reply to STAT has no numeric second field, and the parse throws
-                ' into the Catch below. A "+OK 2 320" reply yields 2.
+                ' ReceiveData throws on any "-ERR" reply, so a rejected login ends in the Catch
+                ' below. A "+OK 2 320" reply to STAT yields 2.
                 Mcount = Integer.Parse(strRet.Split(" "c)(1))
                 SendData(ns, "QUIT" & vbCrLf)
                 strRet = ReceiveData(ns)
