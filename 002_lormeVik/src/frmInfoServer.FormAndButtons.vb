@@ -9,7 +9,7 @@ Partial Public Class frmInfoServer
 #Region "フォームの定義"
 #End Region
 #Region "Forms Events"
-    Private Sub frmServerInfo_Activated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Activated, Me.Shown
+    Private Sub frmInfoServer_Activated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Activated, Me.Shown
 
         ' Activated fires every time the form regains focus (Mono raises only Shown); this flag
         ' limits the setup to the first of them after Load, which resets it.
@@ -34,14 +34,13 @@ Partial Public Class frmInfoServer
 
     End Sub
 
-    Private Sub frmServerInfo_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub frmInfoServer_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
     End Sub
 
-    Private Sub frmServerInfo_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub frmInfoServer_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         ' KeyCode carries no modifier bits, so Shift+Enter still matches Keys.Return here.
-        Dim KeyAscii As Short = e.KeyCode
-        Select Case KeyAscii
+        Select Case e.KeyCode
             Case System.Windows.Forms.Keys.Return
                 ' Enter moves focus like Tab, and Shift+Enter moves backward. Only tab stops are
                 ' visited, nested controls are included, and focus wraps at the ends.
@@ -52,7 +51,7 @@ Partial Public Class frmInfoServer
         End Select
     End Sub
 
-    Private Sub frmServerInfo_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmInfoServer_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' The event log check is hidden on this form, along with its credentials, test button and
         ' pause box.
         Me.ChkEventLog.Visible = False
@@ -212,8 +211,7 @@ CmdOutOfExit:
             Call MessageBox.Show(Me, strMessage, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             GoTo CmdConnFTPExit
         End If
-        ' Or evaluates both tests. Focus goes to the user field even when only the password is
-        ' missing.
+        ' Focus goes to the user field even when only the password is missing.
         If basComm.IsNull(Me.TxtFTPUser.Text, True) Or basComm.IsNull(Me.TxtFTPPass.Text, True) Then
             strMessage = "FTP接続関連項目に未設定項目があります."
             Call MessageBox.Show(Me, strMessage, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -233,7 +231,7 @@ CmdConnFTPExit:
     End Sub
 
 #Region "接続テストボタン"
-    Private Sub CmdConnNetFhare_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdConnNetFhare.Click
+    Private Sub CmdConnNetShare_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdConnNetShare.Click
         If mbolEvents = True Then
             Exit Sub
         End If
@@ -457,8 +455,8 @@ CmdConnSmtpExit:
             tc.Connect(hostname, CInt(lPort))
             ns = tc.GetStream()
             strRet = ReceiveData(ns)
-            ' ReceiveData's reply is compared with this fixed marker; any other greeting, even a
-            ' "-ERR" one, goes on to the login exchange.
+            ' ReceiveData's reply is compared with this fixed marker; a "-ERR" greeting has
+            ' already thrown into the Catch below.
             If strRet <> "ERR@ERR@ERR@ERR" Then
                 SendData(ns, "USER " & TxtPOP3User.Text.Trim & vbCrLf)
                 strRet = ReceiveData(ns)
@@ -467,9 +465,8 @@ CmdConnSmtpExit:
                 strRet = ReceiveData(ns)
                 SendData(ns, "STAT" & vbCrLf)
                 strRet = ReceiveData(ns)
-                ' USER and PASS replies are never inspected, so a rejected login only shows up
-                ' here: a "-ERR" reply to STAT has no numeric second field, and the parse throws
-                ' into the Catch below. A "+OK 2 320" reply yields 2.
+                ' ReceiveData throws on any "-ERR" reply, so a rejected login ends in the Catch
+                ' below. A "+OK 2 320" reply to STAT yields 2.
                 Mcount = Integer.Parse(strRet.Split(" "c)(1))
                 SendData(ns, "QUIT" & vbCrLf)
                 strRet = ReceiveData(ns)

@@ -12,14 +12,11 @@ Imports Microsoft.Win32
 Imports Npgsql
 Imports MySql.Data
 Imports MySql.Data.MySqlClient
-Imports MailKit.Net.Imap
 
 Partial Public Class frmInfoServer
 	Inherits System.Windows.Forms.Form
 	
 	Private Sub CmdConnMySQL_Click (sender As Object, e As EventArgs) Handles CmdConnMySQL.Click
-		' Declared As Object, so with Option Strict Off the property sets below are late-bound; a
-		' misspelled property name compiles and fails only at run time.
 		Dim objMySQL As Object = New MySqlConnectionStringBuilder   'MyQSL接続文字列
 		Dim strConnSTR As String = Nothing   'データベース接続文字列
 		Dim strMessage As String = ""   'メッセージ文字列
@@ -249,8 +246,7 @@ exit_cmdPostgre_Click:
 			ChkOracle.BackColor = System.Drawing.Color.LightGreen
 			
 			' The default 1521 is filled in only when the port text does not give a positive
-			' number, so a port the user typed is kept. Exit Sub ends this branch early, so code
-			' added below the End If would be skipped whenever a port is already set.
+			' number, so a port the user typed is kept.
 			If basComm.pIn2Number(TxtOraclePort.Text) > 0 Then Exit Sub
 			TxtOraclePort.Text = CStr(1521)
 		End If
@@ -369,7 +365,7 @@ exit_cmdPostgre_Click:
 		
 	End Sub
 	
-	Private Sub TxtServerName_GotFocus (sender As Object, e As EventArgs) Handles TxtDisplayName.GotFocus
+	Private Sub TxtDisplayName_GotFocus (sender As Object, e As EventArgs) Handles TxtDisplayName.GotFocus
 		' No hint is written while mbolEvents is True.
 		If mbolEvents = True Then Exit Sub
 		objStatusLabel.Text = "サーバー名を設定してください."
@@ -472,17 +468,17 @@ exit_cmdPostgre_Click:
 	
 	Private Sub CmdConnEventLog_Click (sender As Object, e As EventArgs) Handles CmdConnEventLog.Click
 		Dim clsEv As New clsEventLog
-		Dim strTargemComputer As String = TxtIpAddr.Text
+		Dim strTargetComputer As String = TxtIpAddr.Text
 		
 		Dim ret As Boolean = False
 		Dim strEventD() As String = Nothing
 		
-		ret = clsEv.pGetEventLog(strTargemComputer, strEventD)
+		ret = clsEv.pGetEventLog(strTargetComputer, strEventD)
 	End Sub
 	
 	Private Sub cmdSNMP_Click (sender As Object, e As EventArgs) Handles cmdSNMP.Click
-		Dim clsTYpeP As New clsTypePerf
-		Dim strTargemComputer As String = TxtIpAddr.Text
+		Dim clsTypeP As New clsTypePerf
+		Dim strTargetComputer As String = TxtIpAddr.Text
 		
 		Dim ret As Boolean = False
 		Dim strEventD() As String = Nothing
@@ -609,8 +605,7 @@ exit_cmdCPU:
 		Dim strWork As String = ""
 		
 		If (e.Data.GetDataPresent(DataFormats.FileDrop)) Then
-			' GetData returns Object; under Option Strict Off it is converted to String() at run
-			' time. Only the first dropped path is used and the rest are ignored.
+			' Only the first dropped path is used and the rest are ignored.
 			Dim strFilePath As String() = e.Data.GetData(DataFormats.FileDrop)
 			If strFilePath.Length > 0 Then TxtShare.Text = strFilePath(0)
 		End If
@@ -625,7 +620,7 @@ exit_cmdCPU:
 		
 	End Sub
 	
-	Private Sub ChkCPU_CheckedChanged (sender As Object, e As EventArgs) Handles ChkSNMP.CheckedChanged
+	Private Sub ChkSNMP_CheckedChanged (sender As Object, e As EventArgs) Handles ChkSNMP.CheckedChanged
 		If mGetData2Run = False Then
 			Checked2EnabledControl()
 		End If
